@@ -1,0 +1,65 @@
+Option Strict On
+Option Explicit On
+
+Partial Public Class messenger
+
+    '''<summary>
+    '''TextBoxMailBox control.
+    '''</summary>
+    '''<remarks>
+    '''Auto-generated field.
+    '''To modify move field declaration from designer file to code-behind file.
+    '''</remarks>
+    Protected WithEvents TextBoxMailBox As Global.System.Web.UI.WebControls.TextBox
+
+    '''<summary>
+    '''TextBoxMessage control.
+    '''</summary>
+    '''<remarks>
+    '''Auto-generated field.
+    '''To modify move field declaration from designer file to code-behind file.
+    '''</remarks>
+    Protected WithEvents TextBoxMessage As Global.System.Web.UI.WebControls.TextBox
+
+    '''<summary>
+    '''RequiredFieldValidator1 control.
+    '''</summary>
+    '''<remarks>
+    '''Auto-generated field.
+    '''To modify move field declaration from designer file to code-behind file.
+    '''</remarks>
+    Protected WithEvents RequiredFieldValidator1 As Global.System.Web.UI.WebControls.RequiredFieldValidator
+
+    '''<summary>
+    '''ButtonSend control.
+    '''</summary>
+    '''<remarks>
+    '''Auto-generated field.
+    '''To modify move field declaration from designer file to code-behind file.
+    '''</remarks>
+    Protected WithEvents ButtonSend As Global.System.Web.UI.WebControls.Button
+
+    '''<summary>
+    '''Profile property.
+    '''</summary>
+    '''<remarks>
+    '''Auto-generated property.
+    '''</remarks>
+    Protected ReadOnly Property Profile() As Global.System.Web.Profile.DefaultProfile
+        Get
+            Return CType(Context.Profile,Global.System.Web.Profile.DefaultProfile)
+        End Get
+    End Property
+
+    '''<summary>
+    '''ApplicationInstance property.
+    '''</summary>
+    '''<remarks>
+    '''Auto-generated property.
+    '''</remarks>
+    Protected ReadOnly Property ApplicationInstance() As Global.ASP.global_asax
+        Get
+            Return CType(Context.ApplicationInstance,Global.ASP.global_asax)
+        End Get
+    End Property
+End Class

@@ -1,0 +1,4 @@
+Public Partial Class site
+    Inherits System.Web.UI.MasterPage
+
+End Class
