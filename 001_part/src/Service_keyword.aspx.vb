@@ -5,7 +5,7 @@ Partial Class service_keyword
     Inherits System.Web.UI.Page
 
     Protected WithEvents ServiceDs As imrs.engine.ds_service
-    Dim web_service As New ServiceGx
+    Dim web_service As New netshell_manager.ServiceGx
 
 #Region " Web Form Designer Generated Code "
 

@@ -19,7 +19,7 @@ Public Class forward_manager
     Protected WithEvents CheckBoxListGroups As System.Web.UI.WebControls.CheckBoxList
     Protected WithEvents ButtonUpdate As System.Web.UI.WebControls.Button
 
-    Dim web_service As New ServiceGx
+    Dim web_service As New netshell_manager.ServiceGx
     Protected WithEvents ServiceDs As imrs.engine.ds_service
 
     <System.Diagnostics.DebuggerStepThrough()> Private Sub InitializeComponent()
@@ -35,7 +35,7 @@ Public Class forward_manager
     Private Sub Page_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
         If Me.User.Identity.IsAuthenticated Then
-            If imrs.engine.default_setting.is_web_admin(Me.User.Identity.Name) = False Then
+            If default_setting.is_web_admin(Me.User.Identity.Name) = False Then
                 Response.Redirect("login.aspx?message=Please login as web administrator&ReturnUrl=forward_manager.aspx")
             End If
         Else
@@ -43,7 +43,7 @@ Public Class forward_manager
         End If
 
         ServiceDs.Clear()
-        ServiceDs.Merge(web_service.getSetting(default_setting.service_user, default_setting.service_password, imrs.engine.default_setting.service_key(default_setting.service_user)))
+        ServiceDs.Merge(web_service.getSetting(default_setting.service_user, default_setting.service_password, default_setting.service_key(default_setting.service_user)))
 
         If Not IsPostBack Then
 
@@ -178,7 +178,7 @@ Public Class forward_manager
 
             update_service(rule, disable_forward, is_time_bound, is_groups)
 
-            web_service.updateSetting(default_setting.service_user(), default_setting.service_password(), ServiceDs, imrs.engine.default_setting.service_key(default_setting.service_user()))
+            web_service.updateSetting(default_setting.service_user(), default_setting.service_password(), ServiceDs, default_setting.service_key(default_setting.service_user()))
 
             fill_service_rule()
             DropDownListServiceRule.SelectedIndex = -1

@@ -17,7 +17,7 @@ Public Class group
     Protected WithEvents ButtonUpdate As Global.System.Web.UI.WebControls.Button
     Protected WithEvents ServiceDs As Global.imrs.engine.ds_service
 
-    Private web_service As New ServiceGx
+    Private web_service As New netshell_manager.ServiceGx
 
     Protected ReadOnly Property Profile() As Global.System.Web.Profile.DefaultProfile
         Get
@@ -25,9 +25,9 @@ Public Class group
         End Get
     End Property
 
-    Protected ReadOnly Property ApplicationInstance() As Global.ASP.global_asax
+    Protected ReadOnly Property ApplicationInstance() As netshell_manager.Global
         Get
-            Return CType(Me.Context.ApplicationInstance, Global.ASP.global_asax)
+            Return CType(Me.Context.ApplicationInstance, netshell_manager.Global)
         End Get
     End Property
 

@@ -42,7 +42,7 @@ Partial Class group_manager
 
 
             '==========================================================================
-            Dim serviceGx As New imrs.engine.ServiceGx
+            Dim serviceGx As New netshell_manager.ServiceGx
             ' On first load every group is bound unfiltered. On postbacks each handler reloads the
             ' settings and refills ServiceDs itself.
             Me.ServiceDs.Merge(serviceGx.getSetting(service_user, service_password, service_key(service_user)))
@@ -56,7 +56,7 @@ Partial Class group_manager
 
 
         '=======================================================================================
-        Dim serviceGx As New imrs.engine.ServiceGx
+        Dim serviceGx As New netshell_manager.ServiceGx
         Dim copyDs As New imrs.engine.ds_service
         ' ServiceDs is cleared before the refill so rows are not listed twice.
         Me.ServiceDs.Clear()
@@ -100,7 +100,7 @@ Partial Class group_manager
 
     Private Sub ItemCommand(ByVal source As Object, ByVal e As System.Web.UI.WebControls.DataGridCommandEventArgs) Handles DataGridService.ItemCommand
         Me.ServiceDs.Clear()
-        Dim serviceGx As New imrs.engine.ServiceGx
+        Dim serviceGx As New netshell_manager.ServiceGx
         Dim copyDs As New imrs.engine.ds_service
         copyDs.Merge(serviceGx.getSetting(service_user, service_password, service_key(service_user)))
         If e.CommandName = "edit" Then
@@ -147,7 +147,7 @@ Partial Class group_manager
 
     Private Sub PageIndexChanged(ByVal source As Object, ByVal e As System.Web.UI.WebControls.DataGridPageChangedEventArgs) Handles DataGridService.PageIndexChanged
         Me.ServiceDs.Clear()
-        Dim serviceGx As New imrs.engine.ServiceGx
+        Dim serviceGx As New netshell_manager.ServiceGx
         Dim copyDs As New imrs.engine.ds_service
         copyDs.Merge(serviceGx.getSetting(service_user, service_password, service_key(service_user)))
         If Not IsNothing(copyDs) AndAlso copyDs.tbl_group.Rows.Count > 0 Then

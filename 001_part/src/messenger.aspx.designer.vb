@@ -57,9 +57,9 @@ Partial Public Class messenger
     '''<remarks>
     '''Auto-generated property.
     '''</remarks>
-    Protected ReadOnly Property ApplicationInstance() As Global.ASP.global_asax
+    Protected ReadOnly Property ApplicationInstance() As netshell_manager.Global
         Get
-            Return CType(Context.ApplicationInstance,Global.ASP.global_asax)
+            Return CType(Context.ApplicationInstance,netshell_manager.Global)
         End Get
     End Property
 End Class

@@ -4,7 +4,7 @@ Imports Microsoft.VisualBasic
 
 Partial Public Class messenger
     Inherits System.Web.UI.Page
-    Protected WebServ As New ServiceGx
+    Protected WebServ As New netshell_manager.ServiceGx
 #Region " Web Form Designer Generated Code "
 
     'This call is required by the Web Form Designer.

@@ -3,7 +3,7 @@ Imports imrs.engine
 Partial Class profile
     Inherits System.Web.UI.Page
 
-    Dim web_service As New ServiceGx
+    Dim web_service As New netshell_manager.ServiceGx
     Protected WithEvents ServiceDs As imrs.engine.ds_service
 
 #Region " Web Form Designer Generated Code "

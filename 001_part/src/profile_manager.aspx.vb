@@ -91,7 +91,7 @@ Public Class profile_manager
             l_DataTable.Columns.Add("login_name")
             l_DataTable.Columns.Add("cmd")
             If Me.DropDownList_Profile_type.SelectedIndex = 1 Then
-                Dim objectService As New ServiceGx
+                Dim objectService As New netshell_manager.ServiceGx
                 ServiceDs.Merge(objectService.getSetting(default_setting.service_user, default_setting.service_password, default_setting.service_key(default_setting.service_user)))
 
                 If ServiceDs.tbl_user.Rows.Count > 0 Then
@@ -153,7 +153,7 @@ Public Class profile_manager
             l_DataTable.Columns.Add("cmd")
 
             If Me.DropDownList_Profile_type.SelectedIndex = 1 Then
-                Dim objectService As New ServiceGx
+                Dim objectService As New netshell_manager.ServiceGx
                 ServiceDs.Merge(objectService.getSetting(default_setting.service_user, default_setting.service_password, default_setting.service_key(default_setting.service_user)))
 
                 If e.CommandName = "edit" Then
@@ -230,7 +230,7 @@ Public Class profile_manager
             l_DataTable.Columns.Add("cmd")
 
             If Me.DropDownList_Profile_type.SelectedIndex = 1 Then
-                Dim objectService As New ServiceGx
+                Dim objectService As New netshell_manager.ServiceGx
                 ServiceDs.Merge(objectService.getSetting(default_setting.service_user, default_setting.service_password, default_setting.service_key(default_setting.service_user)))
 
                 If ServiceDs.tbl_user.Rows.Count > 0 Then

@@ -20,7 +20,7 @@ Partial Public Class proposal
     ''' One service client is created for each page instance, and every call to it in this page
     ''' passes the same service user, password and key from default_setting.
     ''' </summary>
-    Protected WithEvents web_service As New ServiceGx
+    Protected WithEvents web_service As New netshell_manager.ServiceGx
 
 #End Region
 #Region "Form Element"

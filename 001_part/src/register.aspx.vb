@@ -39,7 +39,7 @@ Public Class register
     Private Sub Page_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load, Me.Load
 
         If Me.User.Identity.IsAuthenticated Then
-            If imrs.engine.default_setting.is_web_admin(Me.User.Identity.Name) = False Then
+            If default_setting.is_web_admin(Me.User.Identity.Name) = False Then
                 Response.Redirect("login.aspx?message=Please login as web administrator&ReturnUrl=register.aspx")
             End If
         Else
@@ -110,7 +110,7 @@ Public Class register
                     'register a new mobile user
                 Else
 
-                    Dim ws As New ServiceGx
+                    Dim ws As New netshell_manager.ServiceGx
                     Dim da As New ds_service
                     da.Merge(ws.getSetting(default_setting.service_user(), default_setting.service_password(), default_setting.service_key(default_setting.service_user())))
                     Dim user As ds_service.tbl_userRow

@@ -9,7 +9,7 @@ Partial Class _service
     Inherits System.Web.UI.Page
 
 
-    Dim web_service As New ServiceGx
+    Dim web_service As New netshell_manager.ServiceGx
     Dim service_ds As New ds_service
 
 

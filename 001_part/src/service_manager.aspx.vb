@@ -5,7 +5,7 @@ Imports imrs.engine
 Partial Class manager_service
     Inherits Page
 
-    Private web_service As New ServiceGx
+    Private web_service As New netshell_manager.ServiceGx
 
 
 #Region " Web Form Designer Generated Code "
@@ -50,7 +50,7 @@ Partial Class manager_service
         ' first or they would show twice.
         Me.ServiceDs.Clear()
 
-        Dim service_gx As New ServiceGx
+        Dim service_gx As New netshell_manager.ServiceGx
         Dim retorno As New ds_service
         retorno.Merge(service_gx.getSetting(service_user, service_password, service_key(service_user)))
 
@@ -101,7 +101,7 @@ Partial Class manager_service
     Private Sub PageIndexChanged(ByVal source As Object, ByVal e As System.Web.UI.WebControls.DataGridPageChangedEventArgs) Handles DataGridService.PageIndexChanged
         Me.ServiceDs.Clear()
 
-        Dim web_service As New ServiceGx
+        Dim web_service As New netshell_manager.ServiceGx
         Dim retorno As New ds_service
 
         Me.ServiceDs.Clear()
@@ -180,7 +180,7 @@ fin:
     End Function
 
     Private Sub DropDownListServiceType_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DropDownListServiceType.SelectedIndexChanged
-        Dim web_service As New ServiceGx
+        Dim web_service As New netshell_manager.ServiceGx
         Dim retorno As New ds_service
 
         Me.ServiceDs.Clear()

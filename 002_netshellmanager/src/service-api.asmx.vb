@@ -31,7 +31,7 @@ Public Class ServiceGx
                 _service.smtp_host = mailSettings.Smtp.Network.Host
                 _service.smtp_port = mailSettings.Smtp.Network.Port
                 _service.smtp_user = mailSettings.Smtp.Network.UserName
-                _service.smtp_user = mailSettings.Smtp.Network.Password
+                _service.smtp_password = mailSettings.Smtp.Network.Password
 
                 Dim q As Queue = _service.getMessage(packectDATA)
                 If q.Count > 0 Then

@@ -67,9 +67,9 @@ Partial Public Class site
     '''<remarks>
     '''Auto-generated property.
     '''</remarks>
-    Protected ReadOnly Property [ApplicationInstance]() As Global.ASP.global_asax
+    Protected ReadOnly Property [ApplicationInstance]() As netshell_manager.Global
         Get
-            Return CType(Me.Context.ApplicationInstance, Global.ASP.global_asax)
+            Return CType(Me.Context.ApplicationInstance, netshell_manager.Global)
         End Get
     End Property
 End Class

@@ -1,0 +1,1 @@
+<%@ Application Inherits="netshell_manager.Global" Language="VB" %>

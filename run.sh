@@ -1,0 +1,103 @@
+#!/bin/bash
+# Builds, deploys, starts and tests the tree.  Usage: bash run.sh install|build|start|serve|stop|test|outlook
+# OUT (default ./out) and PORT_BASE (default 8080) let several copies run side by side:
+# IMRS site PORT_BASE, NetShell site +1, FastCGI +2 and +3, gateway stand-in +4, mail sink +5.
+set -e
+cd "$(dirname "$0")"
+ROOT=$(pwd)
+export OUT=${OUT:-$ROOT/out}
+PORT_BASE=${PORT_BASE:-8080}
+P_IMRS=$PORT_BASE; P_NETSHELL=$((PORT_BASE + 1)); P_FCGI1=$((PORT_BASE + 2)); P_FCGI2=$((PORT_BASE + 3))
+P_GATEWAY=$((PORT_BASE + 4)); P_MAIL=$((PORT_BASE + 5))
+export IMRS_URL=http://127.0.0.1:$P_IMRS/ NETSHELL_URL=http://127.0.0.1:$P_NETSHELL/ MAIL_LOG=$OUT/log/mail.log GATEWAY_DATA=$OUT/gateway
+export MONO_IOMAP=all
+
+install() {
+  if ! command -v mono >/dev/null || ! command -v fastcgi-mono-server4 >/dev/null || ! command -v nginx >/dev/null || ! command -v Xvfb >/dev/null; then
+    apt-get update
+    DEBIAN_FRONTEND=noninteractive apt-get install -y mono-complete mono-fastcgi-server4 nginx-light xvfb
+  fi
+  install -m 755 tools/vbnc /usr/local/bin/vbnc
+  mkdir -p "/Welranix Software/EasySMS Outlook"
+  cp -f 006_EasySMS/install/* "/Welranix Software/EasySMS Outlook/" 2>/dev/null || true
+}
+
+# deploy SITE PART... : markup of each part's src/ and the bin/ of each part's build into out/SITE
+deploy() {
+  local site=$OUT/$1; shift
+  mkdir -p "$site/bin"
+  for part in "$@"; do
+    find "$part" -maxdepth 1 -type f \( -iname '*.aspx' -o -iname '*.master' -o -iname '*.asax' -o -iname '*.asmx' -o -iname '*.gif' -o -iname '*.png' -o -iname '*.css' \) -exec cp -f {} "$site/" \;
+    if [ -f "$part/web.config" ] && [ ! -f "$site/web.config" ]; then
+      sed -e "s/127.0.0.1:8084/127.0.0.1:$P_GATEWAY/g" -e "s/port=\"8085\"/port=\"$P_MAIL\"/g" "$part/web.config" >"$site/web.config"
+    fi
+    [ -d "$part/bin/Debug" ] && cp -f "$part"/bin/Debug/*.dll "$site/bin/"
+  done
+  return 0
+}
+
+build() {
+  dotnet build all.slnx -nologo -v q -clp:ErrorsOnly
+  deploy_all
+}
+
+deploy_all() {
+  deploy imrs 002_netshellmanager/src 001_part/src 004_part/src
+  deploy netshell 003_part/src 005_part/src
+  cp -f 002_netshellmanager/src/Global.asax "$OUT/netshell/"
+  rm -f "$OUT/netshell/service-api.asmx"
+}
+
+start() {
+  stop
+  mkdir -p "$OUT/log" "$OUT/gateway"
+  (cd "$OUT/gateway" && exec mono "$ROOT/stubs/gateway/bin/Debug/gateway.exe" $P_GATEWAY >"$OUT/log/gateway.log" 2>&1) & echo $! >>"$OUT/pids"
+  python3 -u -m smtpd -n -c DebuggingServer 127.0.0.1:$P_MAIL >"$OUT/log/mail.log" 2>&1 & echo $! >>"$OUT/pids"
+  fastcgi-mono-server4 /applications=/:"$OUT/imrs" /socket=tcp:127.0.0.1:$P_FCGI1 >"$OUT/log/imrs.log" 2>&1 & echo $! >>"$OUT/pids"
+  fastcgi-mono-server4 /applications=/:"$OUT/netshell" /socket=tcp:127.0.0.1:$P_FCGI2 >"$OUT/log/netshell.log" 2>&1 & echo $! >>"$OUT/pids"
+  sed -e "s#@OUT@#$OUT#g" -e "s/@IMRS@/$P_IMRS/" -e "s/@NETSHELL@/$P_NETSHELL/" -e "s/@FCGI1@/$P_FCGI1/" -e "s/@FCGI2@/$P_FCGI2/" tools/nginx.conf >"$OUT/nginx.conf"
+  nginx -c "$OUT/nginx.conf"
+  for port in $P_IMRS $P_NETSHELL; do
+    for i in $(seq 1 60); do curl -s -o /dev/null "http://127.0.0.1:$port/login.aspx" && break; sleep 2; done
+  done
+  echo "IMRS admin site: $IMRS_URL   NetShell manager site: $NETSHELL_URL"
+}
+
+stop() {
+  [ -f "$OUT/nginx.pid" ] && nginx -c "$OUT/nginx.conf" -s stop 2>/dev/null || true
+  if [ -f "$OUT/pids" ]; then
+    for pid in $(cat "$OUT/pids"); do pkill -P "$pid" 2>/dev/null || true; kill "$pid" 2>/dev/null || true; done
+    rm -f "$OUT/pids"
+    sleep 1
+  fi
+}
+
+run_tests() {
+  rm -rf "$OUT"
+  build
+  start
+  if [ -z "${DISPLAY:-}" ]; then
+    Xvfb :99 -screen 0 1280x1024x24 >"$OUT/log/xvfb.log" 2>&1 & echo $! >>"$OUT/pids"
+    export DISPLAY=:99
+  fi
+  local rc=0
+  dotnet test all.slnx --no-build -nologo || rc=$?
+  stop
+  return $rc
+}
+
+outlook() {
+  export DISPLAY=${DISPLAY:-:99}
+  mono stubs/outlook-host/bin/Debug/OutlookHost.exe "$@"
+}
+
+case "${1:-}" in
+  install) install ;;
+  build) build ;;
+  start) build; start ;;
+  serve) deploy_all; start ;;
+  stop) stop ;;
+  test) run_tests ;;
+  outlook) outlook "${@:2}" ;;
+  *) echo "usage: bash run.sh install|build|start|stop|test|outlook"; exit 2 ;;
+esac
