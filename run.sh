@@ -31,7 +31,7 @@ deploy() {
     if [ -f "$part/web.config" ] && [ ! -f "$site/web.config" ]; then
       sed -e "s/127.0.0.1:8084/127.0.0.1:$P_GATEWAY/g" -e "s/port=\"8085\"/port=\"$P_MAIL\"/g" "$part/web.config" >"$site/web.config"
     fi
-    [ -d "$part/bin/Debug" ] && cp -f "$part"/bin/Debug/*.dll "$site/bin/"
+    [ -d "$part/bin/Debug" ] && cp -f "$part"/bin/Debug/*.dll "$part"/bin/Debug/*.exe "$site/bin/" 2>/dev/null || true
   done
   return 0
 }
@@ -42,9 +42,8 @@ build() {
 }
 
 deploy_all() {
-  deploy imrs 002_netshellmanager/src 001_part/src 004_part/src
-  deploy netshell 003_part/src 005_part/src
-  cp -f 002_netshellmanager/src/Global.asax "$OUT/netshell/"
+  deploy imrs 001_part/src 004_part/src 002_netshellmanager/src
+  deploy netshell 003_part/src 005_part/src 002_netshellmanager/src
   rm -f "$OUT/netshell/service-api.asmx"
 }
 
@@ -81,7 +80,7 @@ run_tests() {
     export DISPLAY=:99
   fi
   local rc=0
-  dotnet test all.slnx --no-build -nologo || rc=$?
+  dotnet test all.slnx --no-build -nologo -m:1 || rc=$?
   stop
   return $rc
 }

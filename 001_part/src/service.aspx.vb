@@ -102,7 +102,7 @@ Partial Class _service
                 ' first. Changing the type therefore opens the new-service form for that type.
                 load_servive_data(DropDownList_Service_Type.SelectedItem.Value & ";" & DropDownList_Service_Rule.Items(0).Value)
             Else
-                ' The rule list is empty only when tbl_service has no rows. This key matches
+                ' fill_service_rule always adds the new entry, so the list is never empty. This key matches
                 ' neither a new-service key nor a row, so the form is cleared and ButtonUpdate is
                 ' disabled.
                 load_servive_data("#####################")
@@ -126,16 +126,15 @@ Partial Class _service
     End Sub
     Private Sub fill_service_rule(ByVal type As String)
         DropDownList_Service_Rule.Items.Clear()
-        ' The "new service rule" entry is added only when the table has rows, so an empty store
-        ' yields an empty list. Entries hold only the suffix N of "Type;N", and rules that do not
+        ' The "new service rule" entry comes first, also for an empty store, so that the first
+        ' service can be added. Entries hold only the suffix N of "Type;N", and rules that do not
         ' split into exactly two parts are left out.
-        If service_ds.tbl_service.Rows.Count > 0 Then
-
             Dim Ar() As String
             Dim li As New ListItem
             li.Text = "new service rule"
             li.Value = "new service rule"
             DropDownList_Service_Rule.Items.Add(li)
+        If service_ds.tbl_service.Rows.Count > 0 Then
             For i As Integer = 0 To service_ds.tbl_service.Rows.Count - 1
                 Dim rws As ds_service.tbl_serviceRow = service_ds.tbl_service.Rows(i)
                 If Not IsNothing(rws) Then

@@ -148,23 +148,23 @@ Partial Class manager_service
         Dim row_service As ds_service.tbl_serviceRow = ds.tbl_service.FindByservice_rule(str_service_rule)
         If Not IsNothing(row_service) Then
             If row_service.service_type.Equals("General") Then
-                Dim row As ds_service.tbl_general_serviceRow = ServiceDs.tbl_general_service.FindByservice_rule(str_service_rule)
+                Dim row As ds_service.tbl_general_serviceRow = ds.tbl_general_service.FindByservice_rule(str_service_rule)
                 If Not IsNothing(row) Then
                     row.Delete()
                 End If
             ElseIf row_service.service_type.Equals("Request") Then
-                Dim row As ds_service.tbl_request_serviceRow = ServiceDs.tbl_request_service.FindByservice_rule(str_service_rule)
+                Dim row As ds_service.tbl_request_serviceRow = ds.tbl_request_service.FindByservice_rule(str_service_rule)
                 If Not IsNothing(row) Then
                     row.Delete()
                 End If
 
             ElseIf row_service.service_type.Equals("Broadcast/Forward") Then
-                Dim row As ds_service.tbl_forward_brodcast_serviceRow = ServiceDs.tbl_forward_brodcast_service.FindByservice_rule(str_service_rule)
+                Dim row As ds_service.tbl_forward_brodcast_serviceRow = ds.tbl_forward_brodcast_service.FindByservice_rule(str_service_rule)
                 If Not IsNothing(row) Then
                     row.Delete()
                 End If
             ElseIf row_service.service_type.Equals("Proposal") Then
-                Dim row As ds_service.tbl_proposal_serviceRow = ServiceDs.tbl_proposal_service.FindByservice_rule(str_service_rule)
+                Dim row As ds_service.tbl_proposal_serviceRow = ds.tbl_proposal_service.FindByservice_rule(str_service_rule)
                 If Not IsNothing(row) Then
                     row.Delete()
                 End If

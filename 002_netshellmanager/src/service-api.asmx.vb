@@ -132,6 +132,7 @@ Public Class ServiceGx
             Dim cfgSector As New AuthenticationSection
             cfgSector = cfg.GetSection("system.web/authentication")
             If Not IsNothing(cfgSector) Then
+                Dim user_count As Integer = cfgSector.Forms.Credentials.Users.Count
                 Dim cfgUser As FormsAuthenticationUser = cfgSector.Forms.Credentials.Users.Get("system")
                 If IsNothing(cfgUser) Then
                     If cfgSector.Forms.Credentials.PasswordFormat = FormsAuthPasswordFormat.SHA1 Then
@@ -158,8 +159,9 @@ Public Class ServiceGx
                         cfgSector.Forms.Credentials.Users.Add(cfgUser)
                     End If
                 End If
+                ' Saved only when a user was added: Mono rewrites an unchanged section without its <forms> element.
+                If cfgSector.Forms.Credentials.Users.Count > user_count Then cfg.Save(ConfigurationSaveMode.Modified)
             End If
-            cfg.Save(ConfigurationSaveMode.Modified)
             Return True
         Catch ex As Exception
             Throw New System.Exception(ex.ToString)

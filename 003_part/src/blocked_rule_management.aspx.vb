@@ -31,7 +31,7 @@ Partial Public Class blocked_rule_manager
         ' dropped rather than kept for another try.
         If Not isAdministrator() Then
             FormsAuthentication.SignOut()
-            Response.Redirect("login.aspx?message=Please login as netshell administrator&ReturnUrl=profile_manager.aspx")
+            Response.Redirect("login.aspx?message=Please login as netshell administrator&ReturnUrl=blocked_rule_management.aspx")
         End If
 
         ' Postbacks skip this; each postback handler fetches and binds the list itself.
@@ -51,6 +51,8 @@ Partial Public Class blocked_rule_manager
         Exit Sub
 
 ErrorHandler:
+        ' Mono's On Error also takes the ThreadAbortException of a Response.Redirect above: end the response as the redirect meant.
+        If TypeOf Err.GetException() Is System.Threading.ThreadAbortException Then Response.End()
         Response.Redirect("error.aspx?description=" & Err.Description & "&url=" & Request.Url.ToString)
 
     End Sub
@@ -218,6 +220,8 @@ ErrorHandler:
         Exit Sub
 
 ErrorHandler:
+        ' Mono's On Error also takes the ThreadAbortException of a Response.Redirect above: end the response as the redirect meant.
+        If TypeOf Err.GetException() Is System.Threading.ThreadAbortException Then Response.End()
         Response.Redirect("error.aspx?description=" & Err.Description & "&url=" & Request.Url.ToString)
 
     End Sub

@@ -49,7 +49,7 @@ Public Class credit_rule
         End If
 
         If Not User.Identity.IsAuthenticated Then
-            Response.Redirect("login.aspx?ReturnUrl=profile.aspx")
+            Response.Redirect("login.aspx?ReturnUrl=credit_rule.aspx")
         End If
 
         ' The list is filled only on the first request. On postback, view state keeps its items.
@@ -58,10 +58,11 @@ Public Class credit_rule
             Dim netshell_service_ds As netshell_ds = netshell_manager.module_global.service.get_config(netshell_user, netshell_password)
 
             If Not IsNothing(netshell_service_ds) Then
-                ' The "[new credit rule]" entry is added only when at least one rule exists.
+                ' The "[new credit rule]" entry is there also when no rule exists yet, so the first
+                ' rule can be added.
+                'new credit rule
+                DropDownListKey.Items.Add("[new credit rule]")
                 If netshell_service_ds.tblCreditRule.Rows.Count > 0 Then
-                    'new credit rule
-                    DropDownListKey.Items.Add("[new credit rule]")
 
                     Dim i As Long
                     For i = 0 To netshell_service_ds.tblCreditRule.Rows.Count - 1
@@ -104,12 +105,14 @@ Public Class credit_rule
         Else
             'unauthenticate user
             FormsAuthentication.SignOut()
-            Response.Redirect("login.aspx?message=Please login as netshell administrator&ReturnUrl=profile_manager.aspx")
+            Response.Redirect("login.aspx?message=Please login as netshell administrator&ReturnUrl=credit_rule.aspx")
         End If
 
         ' Without this exit, the normal path would fall through into the error handler.
         Exit Sub
 ErrorHandler:
+        ' Mono's On Error also takes the ThreadAbortException of a Response.Redirect above: end the response as the redirect meant.
+        If TypeOf Err.GetException() Is System.Threading.ThreadAbortException Then Response.End()
         Response.Redirect("error.aspx?description=" & Err.Description & "&url=" & Request.Url.ToString())
 
     End Sub

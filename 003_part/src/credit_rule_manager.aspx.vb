@@ -40,7 +40,7 @@ Partial Class credit_rule_manager
         '----------------------------------------------------------------
         If Not netshell_manager.module_global.isAdministrator Then
             FormsAuthentication.SignOut()
-            Response.Redirect("login.aspx?message=Please login as netshell administrator&ReturnUrl=profile_manager.aspx")
+            Response.Redirect("login.aspx?message=Please login as netshell administrator&ReturnUrl=credit_rule_manager.aspx")
         End If
 
         If Not IsPostBack Then
@@ -54,6 +54,8 @@ Partial Class credit_rule_manager
         End If
         Exit Sub
 ErrorHandler:
+        ' Mono's On Error also takes the ThreadAbortException of a Response.Redirect above: end the response as the redirect meant.
+        If TypeOf Err.GetException() Is System.Threading.ThreadAbortException Then Response.End()
         Response.Redirect("error.aspx?description=" & Err.Description & "&url=" & Request.Url.ToString)
     End Sub
 
@@ -196,6 +198,8 @@ ErrorHandler:
         Me.DataBind()
         Exit Sub
 ErrorHandler:
+        ' Mono's On Error also takes the ThreadAbortException of a Response.Redirect above: end the response as the redirect meant.
+        If TypeOf Err.GetException() Is System.Threading.ThreadAbortException Then Response.End()
         Response.Redirect("error.aspx?description=" & Err.Description & "&url=" & Request.Url.ToString)
     End Sub
 

@@ -292,7 +292,7 @@ L0:
     ''' </summary>
     Private Sub ButtonXSaveAsNote_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonXSaveAsNote.Click
         On Error Resume Next
-        Dim ind As [Integer]
+        Dim ind As Integer
         For ind = 0 To ListView1.CheckedItems.Count - 1 Step 1
             Dim item As ListViewItem = ListView1.CheckedItems(ind)
 
