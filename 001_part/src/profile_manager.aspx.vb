@@ -157,7 +157,7 @@ Public Class profile_manager
                 ServiceDs.Merge(objectService.getSetting(default_setting.service_user, default_setting.service_password, default_setting.service_key(default_setting.service_user)))
 
                 If e.CommandName = "edit" Then
-                    Response.Redirect("mobile_profile.aspx?profile_key=" + e.CommandArgument)
+                    Response.Redirect("mobile_profile.aspx?profile_key=" + e.CommandArgument, False)
                 ElseIf e.CommandName = "remove" Then
                     remove_mobile_profile(e.CommandArgument, ServiceDs)
                     objectService.updateSetting(default_setting.service_user, default_setting.service_password, ServiceDs, default_setting.service_key(default_setting.service_user))

@@ -7,5 +7,13 @@
 <asp:DropDownList ID="DropDownListItem" runat="server" AutoPostBack="True" />
 <asp:Label ID="Label4" runat="server" Text="User" />
 <asp:DropDownList ID="DropDownListUser" runat="server" AutoPostBack="True" />
-<asp:DataGrid ID="DataGridProposal" runat="server" AllowPaging="True" />
+<asp:DataGrid ID="DataGridProposal" runat="server" AllowPaging="True" AutoGenerateColumns="False">
+<Columns>
+<asp:BoundColumn DataField="proposal_date_time" HeaderText="Date" />
+<asp:BoundColumn DataField="proposal_type" HeaderText="Type" />
+<asp:BoundColumn DataField="proposal_item" HeaderText="Item" />
+<asp:BoundColumn DataField="proposal_rate" HeaderText="Rate" />
+<asp:BoundColumn DataField="contect_person" HeaderText="User" />
+</Columns>
+</asp:DataGrid>
 </asp:Content>

@@ -264,7 +264,8 @@ Partial Public Class proposal
         End If
 
         ' The grid shows only the filtered copy, and ProposalDs itself is left untouched.
-        DataGridProposal.DataSource = ds.tbl_proposal
+        DataGridProposal.DataSource = ds.tbl_proposal.DefaultView
+        DataGridProposal.CurrentPageIndex = 0
         ' Page.DataBind binds every control on the page, the grid included.
         DataBind()
 
@@ -412,7 +413,7 @@ Partial Public Class proposal
                     Next
                 End If
             End If
-            DataGridProposal.DataSource = ds.tbl_proposal
+            DataGridProposal.DataSource = ds.tbl_proposal.DefaultView
             ' The new page index is set before DataBind, so the grid renders the requested page of
             ' the rebuilt rows.
             DataGridProposal.CurrentPageIndex = e.NewPageIndex

@@ -96,6 +96,8 @@ Public Class register
                                     auth.Forms.Credentials.Users.Add(item)
                                 End If
                                 conf.Save(System.Configuration.ConfigurationSaveMode.Modified)
+                                ' Mono does not restart the site on its own web.config saves; restart it so the new user can sign in.
+                                HttpRuntime.UnloadAppDomain()
                                 'transfer to new profile
                                 Response.Redirect("new_profile.aspx?profile=web&key=" + Me.TextBox_User_Name.Text)
                             Else

@@ -9,7 +9,7 @@
         <asp:ListItem>Broadcast/Forward</asp:ListItem>
     </asp:DropDownList>
     <a href="service.aspx?new_service=general">New service</a>
-    <asp:DataGrid ID="DataGridService" runat="server" AutoGenerateColumns="false" AllowPaging="true" PageSize="10" CellPadding="3">
+    <asp:DataGrid ID="DataGridService" runat="server" DataSource='<%# ServiceDs %>' DataMember="tbl_service" AutoGenerateColumns="false" AllowPaging="true" PageSize="10" CellPadding="3">
         <PagerStyle Mode="NumericPages" />
         <Columns>
             <asp:BoundColumn DataField="service_rule" HeaderText="Rule" />

@@ -72,7 +72,7 @@ L0:
         load_user_setting()
         If IsStarlinkDefaultGateway Then
             Dim starlink_server As New service.starlink.ServiceNeXT
-            Dim str_groups() As String = txtMobile.Text.Split(vbCr)
+            Dim str_groups() As String = txtMobile.Lines
             Dim queue As Queue = New Queue
             Dim mobile_num As String
             Dim a_mobile_num() As String
@@ -88,8 +88,7 @@ L0:
                 If (a_mobile_num.Length = 1) Then : mobile_num = a_mobile_num(LBound(a_mobile_num))
                 Else : mobile_num = a_mobile_num(LBound(a_mobile_num) + 1)
                 End If
-                ' Splitting on vbCr leaves the vbLf of a CRLF at the start of the next entry, and
-                ' Trim removes it before validation.
+                ' Lines splits on CRLF and on the LF that Mono's text box puts in; Trim drops the spaces.
                 mobile_num = mobile_num.Trim
                 str_mobile = str_mobile.Trim
                 If Me.IsValidAddress(mobile_num.Trim) Then
@@ -137,7 +136,7 @@ L0:
             queue = Nothing
         Else
             Dim netshell_server As New service.netshell.ServiceNeXT
-            Dim str_groups() As String = txtMobile.Text.Split(vbCr)
+            Dim str_groups() As String = txtMobile.Lines
             Dim queue As Queue = New Queue
             Dim mobile_num As String
             Dim a_mobile_num() As String

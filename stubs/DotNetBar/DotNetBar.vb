@@ -68,6 +68,15 @@ Namespace DevComponents.DotNetBar
         Public Property CallBasePaintBackground As Boolean
         Public Property ColorTable As eButtonColor
         Public Property Style As eDotNetBarStyle
+
+        ''' <summary>
+        ''' Like DotNetBar's, the button draws itself: the frame in the system's button look, the
+        ''' caption on one line, centred and unclipped (so a tall font still shows it).
+        ''' </summary>
+        Protected Overrides Sub OnPaint(ByVal e As PaintEventArgs)
+            ButtonRenderer.DrawButton(e.Graphics, ClientRectangle, If(Enabled, VisualStyles.PushButtonState.Normal, VisualStyles.PushButtonState.Disabled))
+            TextRenderer.DrawText(e.Graphics, Text, Font, ClientRectangle, If(Enabled, ForeColor, SystemColors.GrayText), TextFormatFlags.HorizontalCenter Or TextFormatFlags.VerticalCenter Or TextFormatFlags.SingleLine Or TextFormatFlags.NoClipping)
+        End Sub
     End Class
 
     Public Class LabelX
