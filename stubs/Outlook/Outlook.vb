@@ -15,8 +15,6 @@ End Namespace
 Namespace Microsoft.Office.Interop.Outlook
 
     Public Enum OlItemType
-        olMailItem = 0
-        olContactItem = 2
         olNoteItem = 5
     End Enum
 
@@ -46,7 +44,6 @@ Namespace Microsoft.Office.Interop.Outlook
 
         Public Function CreateItem(ByVal itemType As OlItemType) As Object
             If itemType = OlItemType.olNoteItem Then Return New NoteItem(_session.GetDefaultFolder(OlDefaultFolders.olFolderNotes))
-            If itemType = OlItemType.olContactItem Then Return New ContactItem
             Throw New NotSupportedException("This Outlook cannot create items of type " & itemType.ToString)
         End Function
     End Class
@@ -98,26 +95,18 @@ Namespace Microsoft.Office.Interop.Outlook
         End Sub
     End Class
 
-    ''' <summary>Sub-folders, found by name or by 1-based index.</summary>
+    ''' <summary>Sub-folders, found by name.</summary>
     Public Class Folders
         Private ReadOnly _list As New List(Of MAPIFolder)
         Friend Sub Add(ByVal folder As MAPIFolder)
             _list.Add(folder)
         End Sub
-        Public ReadOnly Property Count As Integer
+        Default Public ReadOnly Property Item(ByVal name As String) As MAPIFolder
             Get
-                Return _list.Count
-            End Get
-        End Property
-        Default Public ReadOnly Property Item(ByVal index As Object) As MAPIFolder
-            Get
-                If TypeOf index Is String Then
-                    For Each f As MAPIFolder In _list
-                        If String.Equals(f.Name, CStr(index), StringComparison.OrdinalIgnoreCase) Then Return f
-                    Next
-                    Throw New KeyNotFoundException("The folder """ & CStr(index) & """ does not exist.")
-                End If
-                Return _list(CInt(index) - 1)
+                For Each f As MAPIFolder In _list
+                    If String.Equals(f.Name, name, StringComparison.OrdinalIgnoreCase) Then Return f
+                Next
+                Throw New KeyNotFoundException("The folder """ & name & """ does not exist.")
             End Get
         End Property
     End Class

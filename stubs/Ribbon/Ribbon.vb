@@ -12,10 +12,6 @@ Namespace Microsoft.Office.Tools.Ribbon
 
     Public Class RibbonControlEventArgs
         Inherits EventArgs
-        Public ReadOnly Property Control As RibbonControl
-        Public Sub New(ByVal control As RibbonControl)
-            Me.Control = control
-        End Sub
     End Class
 
     Public Class RibbonControl
@@ -35,7 +31,7 @@ Namespace Microsoft.Office.Tools.Ribbon
         Public Event Click(ByVal sender As Object, ByVal e As RibbonControlEventArgs)
         ''' <summary>Called by the host when the user clicks the button.</summary>
         Public Sub PerformClick()
-            RaiseEvent Click(Me, New RibbonControlEventArgs(Me))
+            RaiseEvent Click(Me, New RibbonControlEventArgs)
         End Sub
     End Class
 
@@ -77,9 +73,6 @@ Namespace Microsoft.Office.Tools.Ribbon
         Inherits System.Collections.ObjectModel.ReadOnlyCollection(Of OfficeRibbon)
         Public Sub New()
             MyBase.New(New List(Of OfficeRibbon))
-        End Sub
-        Public Sub New(ByVal ribbons As IList(Of OfficeRibbon))
-            MyBase.New(ribbons)
         End Sub
         Protected Function GetRibbon(Of T As OfficeRibbon)() As T
             Return Items.OfType(Of T)().FirstOrDefault()

@@ -176,7 +176,7 @@ Public Class JobTests
             Sub(f)
                 Assert.Equal("About " & f.LabelX1.Text, f.Text)
                 Assert.Matches("^\d+\.\d+\.\d+\.\d+$", f.LabelX2.Text)
-                Assert.Contains(vbNewLine & "EasySMS, 9.0.0.0", f.LabelXModule.Text)
+                Assert.Contains(vbNewLine & "EasySMS, 1.0.0.0", f.LabelXModule.Text)
             End Sub)
     End Sub
 End Class

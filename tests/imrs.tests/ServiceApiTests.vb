@@ -29,7 +29,8 @@ Public Class ServiceApiTests
 
     Private Shared Sub Service(ByVal ds As DataSet, ByVal rule As String, ByVal name As String, ByVal keywords As String, ByVal login As String, Optional ByVal disabled As String = "false", Optional ByVal by As String = "Keyword")
         Add(ds, "tbl_service", "service_rule", rule, "service_type", rule.Split(";"c)(0), "service_name", name, "keyword_number_by", by,
-            "keyword_number", keywords, "is_login_required", login, "is_disable_service", disabled, "update_time", Now)
+            "keyword_number", keywords, "is_login_required", login, "is_disable_service", disabled, "update_time", Now,
+            "auto_forward_groups", "", "auto_forward_rule", "Never", "is_disable_auto_forward", "true")
     End Sub
 
     Private Shared Sub User(ByVal ds As DataSet, ByVal login As String, ByVal mobile As String, ByVal groups As String, Optional ByVal active As Integer = 0,
