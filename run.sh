@@ -13,11 +13,12 @@ export IMRS_URL=http://127.0.0.1:$P_IMRS/ NETSHELL_URL=http://127.0.0.1:$P_NETSH
 export MONO_IOMAP=all
 
 install() {
-  if ! command -v mono >/dev/null || ! command -v fastcgi-mono-server4 >/dev/null || ! command -v nginx >/dev/null || ! command -v Xvfb >/dev/null; then
+  local packages="mono-complete mono-fastcgi-server4 nginx-light xvfb fonts-crosextra-carlito curl"
+  if ! dpkg -s $packages >/dev/null 2>&1; then
     apt-get update
-    DEBIAN_FRONTEND=noninteractive apt-get install -y mono-complete mono-fastcgi-server4 nginx-light xvfb
+    DEBIAN_FRONTEND=noninteractive apt-get install -y $packages
   fi
-  install -m 755 tools/vbnc /usr/local/bin/vbnc
+  command install -m 755 tools/vbnc /usr/local/bin/vbnc
   mkdir -p "/Welranix Software/EasySMS Outlook"
   cp -f 006_EasySMS/install/* "/Welranix Software/EasySMS Outlook/" 2>/dev/null || true
 }
@@ -98,5 +99,5 @@ case "${1:-}" in
   stop) stop ;;
   test) run_tests ;;
   outlook) outlook "${@:2}" ;;
-  *) echo "usage: bash run.sh install|build|start|stop|test|outlook"; exit 2 ;;
+  *) echo "usage: bash run.sh install|build|start|serve|stop|test|outlook"; exit 2 ;;
 esac
