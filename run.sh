@@ -79,6 +79,7 @@ run_tests() {
   if [ -z "${DISPLAY:-}" ]; then
     Xvfb :99 -screen 0 1280x1024x24 >"$OUT/log/xvfb.log" 2>&1 & echo $! >>"$OUT/pids"
     export DISPLAY=:99
+    for i in $(seq 1 50); do [ -e /tmp/.X11-unix/X99 ] && break; sleep 0.2; done
   fi
   local rc=0
   dotnet test all.slnx --no-build -nologo -m:1 || rc=$?

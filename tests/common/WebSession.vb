@@ -56,7 +56,19 @@ Public Class WebSession
         Return BaseUrl & path.TrimStart("/"c)
     End Function
 
+    ''' <summary>Sends the request again while the site is restarting (it restarts itself after a web.config save): the server then answers 502 or reports an unloaded AppDomain.</summary>
     Private Function Send(ByVal target As String, ByVal body As String) As String
+        For attempt As Integer = 1 To 30
+            SendOnce(target, body)
+            If Status < 502 AndAlso Not Html.Contains("AppDomainUnloadedException") Then Exit For
+            Threading.Thread.Sleep(1000)
+            ' a redirect that the restart broke is followed again, not the form posted twice
+            If Url <> target Then target = Url : body = Nothing
+        Next
+        Return Html
+    End Function
+
+    Private Function SendOnce(ByVal target As String, ByVal body As String) As String
         Dim req As HttpWebRequest = CType(WebRequest.Create(target), HttpWebRequest)
         req.CookieContainer = Cookies
         req.AllowAutoRedirect = True
