@@ -77,7 +77,7 @@ run_tests() {
   build
   start
   if [ -z "${DISPLAY:-}" ]; then
-    Xvfb :99 -screen 0 1280x1024x24 >"$OUT/log/xvfb.log" 2>&1 & echo $! >>"$OUT/pids"
+    Xvfb :99 -noreset -screen 0 1280x1024x24 >"$OUT/log/xvfb.log" 2>&1 & echo $! >>"$OUT/pids"
     export DISPLAY=:99
     for i in $(seq 1 50); do [ -e /tmp/.X11-unix/X99 ] && break; sleep 0.2; done
   fi
