@@ -125,7 +125,7 @@ l0:
         On Error GoTo l0
         If ListBox1.InvokeRequired Then
             Dim d As New addlogCallback(AddressOf add_log)
-            Me.Invoke(d, type, msg)
+            ListBox1.Invoke(d, type, msg)
         Else
 l2:
             If Not lk.IsWriterLockHeld Then

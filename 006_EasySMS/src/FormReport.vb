@@ -82,7 +82,7 @@ Partial Public Class FormReport
         ' control is touched.
         If Me.ListBox1.InvokeRequired Then
             Dim d As New addlogCallback(AddressOf Me.add_log)
-            Me.Invoke(d, New Object() {type, msg})
+            Me.ListBox1.Invoke(d, New Object() {type, msg})
         Else
             Do Until Not FormReport.lk.IsWriterLockHeld
                 Thread.Sleep(1000)

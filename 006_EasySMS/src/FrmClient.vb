@@ -201,7 +201,7 @@ L0:
         ' add_log is called from the sending thread, so it calls itself again on the UI thread.
         If Me.ListBox1.InvokeRequired Then
             Dim d As New addlogCallback(AddressOf Me.add_log)
-            Me.Invoke(d, New Object() {type, msg})
+            Me.ListBox1.Invoke(d, New Object() {type, msg})
         Else
             Me.ListBox1.Items.Add(Now.ToString & " : " & type)
             ' Long messages are split into trimmed 45-character rows. For example, 100 characters
