@@ -10,7 +10,6 @@ Imports Xunit
 ''' pages, driven over HTTP as served (IMRS_URL), with postbacks as a browser makes them.
 ''' </summary>
 Public Class AdminPagesTests
-    Private Shared ReadOnly Site As String = If(Environment.GetEnvironmentVariable("IMRS_URL"), "http://127.0.0.1:8080/")
     Private ReadOnly Tag As String = Guid.NewGuid.ToString("N").Substring(0, 6)
 
     ' job 1
@@ -182,31 +181,6 @@ Public Class AdminPagesTests
     End Sub
 
 #Region "helpers"
-    Private Shared Function F(ByVal ParamArray kv() As String) As Dictionary(Of String, String)
-        Dim d As New Dictionary(Of String, String)
-        For i As Integer = 0 To kv.Length - 1 Step 2
-            d(kv(i)) = kv(i + 1)
-        Next
-        Return d
-    End Function
-
-    Private Shared Sub SignIn(ByVal s As WebSession, ByVal user As String, ByVal password As String)
-        s.PostBack(F(s.FieldName("UserName"), user, s.FieldName("Password"), password, s.FieldName("LoginButton"), "Log In"))
-    End Sub
-
-    Private Shared Function Admin() As WebSession
-        Dim s As New WebSession(Site)
-        s.Get("login.aspx?ReturnUrl=Service_keyword.aspx")
-        SignIn(s, "system", "<SYSTEM_PASSWORD>")
-        Return s
-    End Function
-
-    Private Shared Sub Register(ByVal s As WebSession, ByVal query As String, ByVal name As String, ByVal password As String)
-        s.Get("register.aspx" & query)
-        s.PostBack(F(s.FieldName("TextBox_User_Name"), name, s.FieldName("TextBox_Password"), password,
-                     s.FieldName("TextBox_retype_password"), password, s.FieldName("Button_register"), "Register"))
-    End Sub
-
     ''' <summary>Adds a service through service.aspx?new_service= and returns its rule "Type;N".</summary>
     Private Shared Function AddService(ByVal s As WebSession, ByVal kind As String, ByVal name As String, ByVal ParamArray more() As String) As String
         s.Get("service.aspx?new_service=" & kind)

@@ -8,7 +8,6 @@ Imports Xunit
 ''' HTTP as served (IMRS_URL), with their data made through the site's own pages.
 ''' </summary>
 Public Class ProfilePagesTests
-    Private Shared ReadOnly Site As String = If(Environment.GetEnvironmentVariable("IMRS_URL"), "http://127.0.0.1:8080/")
     Private ReadOnly Tag As String = Guid.NewGuid.ToString("N").Substring(0, 6)
 
     ' job 6: new public group with a subscribed service, then reloaded by ?group_rule=
@@ -183,21 +182,6 @@ Public Class ProfilePagesTests
     End Sub
 
 #Region "helpers"
-    Private Shared Function Admin() As WebSession
-        Dim s As New WebSession(Site)
-        s.Get("login.aspx?ReturnUrl=messenger.aspx")
-        s.PostBack(F(s.FieldName("UserName"), "system", s.FieldName("Password"), "<SYSTEM_PASSWORD>", s.FieldName("LoginButton"), "Log In"))
-        Return s
-    End Function
-
-    Private Shared Function F(ByVal ParamArray kv() As String) As Dictionary(Of String, String)
-        Dim d As New Dictionary(Of String, String)
-        For i As Integer = 0 To kv.Length - 1 Step 2
-            d(kv(i)) = kv(i + 1)
-        Next
-        Return d
-    End Function
-
     ''' <summary>Chooses a value of an AutoPostBack list.</summary>
     Private Shared Sub Pick(ByVal s As WebSession, ByVal id As String, ByVal value As String)
         s.PostBack(F(s.FieldName(id), value), s.FieldName(id))
@@ -260,9 +244,7 @@ Public Class ProfilePagesTests
     End Function
 
     Private Shared Sub Register(ByVal s As WebSession, ByVal name As String, ByVal kind As String)
-        s.Get("register.aspx?new_profile=" & kind)
-        s.PostBack(F(s.FieldName("TextBox_User_Name"), name, s.FieldName("TextBox_Password"), "abc12345",
-                     s.FieldName("TextBox_retype_password"), "abc12345", s.FieldName("Button_register"), "Register"))
+        SitePages.Register(s, "?new_profile=" & kind, name, "abc12345")
         Assert.Contains("new_profile.aspx", s.Url)
     End Sub
 
