@@ -111,6 +111,9 @@ Public MustInherit Class AddInTestBase
                                        failure = ex
                                    End Try
                                    done = True
+                                   ' the dialogs' worker threads log into ListBox1: let them finish first
+                                   Dim log As ListBox = dialog.Controls.Find("ListBox1", True).OfType(Of ListBox)().FirstOrDefault()
+                                   If log IsNot Nothing AndAlso dialog.Visible Then Settle(log)
                                    If dialog.Visible Then dialog.Close()
                                End Sub
         timer.Start()
@@ -130,6 +133,16 @@ Public MustInherit Class AddInTestBase
         Dim until As Date = Now.AddSeconds(20)
         Do Until condition()
             Assert.True(Now < until, "timed out waiting for " & what)
+            Application.DoEvents()
+            Threading.Thread.Sleep(50)
+        Loop
+    End Sub
+
+    ''' <summary>Keeps the dialog's messages flowing until list has not grown for a second, so no worker thread still logs into the dialog when it closes.</summary>
+    Protected Shared Sub Settle(ByVal list As ListBox)
+        Dim count As Integer = -1, since As Date = Now
+        Do Until Now - since > TimeSpan.FromSeconds(1)
+            If list.Items.Count <> count Then count = list.Items.Count : since = Now
             Application.DoEvents()
             Threading.Thread.Sleep(50)
         Loop
