@@ -82,7 +82,7 @@ run_tests() {
     for i in $(seq 1 50); do [ -e /tmp/.X11-unix/X99 ] && break; sleep 0.2; done
   fi
   local rc=0
-  dotnet test all.slnx --no-build -nologo -m:1 >"$OUT/log/test.log" 2>&1 || rc=$?
+  timeout 1800 dotnet test all.slnx --no-build -nologo -m:1 >"$OUT/log/test.log" 2>&1 || rc=$?
   cat "$OUT/log/test.log"
   grep -o 'Failed: *[0-9]*, Passed: *[0-9]*' "$OUT/log/test.log" | tr -dc '0-9,\n' |
     awk -F, '{f += $1; p += $2} END {print p " passed, " f " failed"}'
