@@ -295,6 +295,7 @@ Public Class profile_manager
                     If Not IsNothing(l_user) Then
                         l_AuthenticationSection.Forms.Credentials.Users.Remove(l_arr(UBound(l_arr, 1)))
                         config.Save()
+                        default_setting.restart_after_config_save()
                     End If
                 End If
             End If
@@ -336,6 +337,7 @@ Public Class profile_manager
                             l_user.Password = password
                         End If
                         config.Save(ConfigurationSaveMode.Modified)
+                        default_setting.restart_after_config_save()
                         'send password recovery mail  
                         Dim l_Client As SmtpClient = New SmtpClient
                         Dim l_message As New MailMessage("servicegx@" + System.Environment.UserDomainName, l_arr(UBound(l_arr, 1)))

@@ -96,12 +96,7 @@ Public Class register
                                     auth.Forms.Credentials.Users.Add(item)
                                 End If
                                 conf.Save(System.Configuration.ConfigurationSaveMode.Modified)
-                                ' Mono does not restart the site on its own web.config saves; restart it so the new user can sign in,
-                                ' a second later, so that this response is sent first.
-                                Threading.ThreadPool.QueueUserWorkItem(Sub(state)
-                                                                           Threading.Thread.Sleep(1000)
-                                                                           HttpRuntime.UnloadAppDomain()
-                                                                       End Sub)
+                                default_setting.restart_after_config_save()
                                 'transfer to new profile
                                 Response.Redirect("new_profile.aspx?profile=web&key=" + Me.TextBox_User_Name.Text)
                             Else

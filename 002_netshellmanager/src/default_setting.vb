@@ -53,5 +53,13 @@ Public Module default_setting
     Public Function service_key(ByVal user As String) As String
         Return FormsAuthentication.HashPasswordForStoringInConfigFile(user & Environment.MachineName & "<SERVICE_KEY_SALT>", "SHA1")
     End Function
+    ' Mono does not restart the site on its own web.config saves; restart it so that changed credentials take effect,
+    ' a second later, so that the current response is sent first.
+    Public Sub restart_after_config_save()
+        Threading.ThreadPool.QueueUserWorkItem(Sub(state)
+                                                   Threading.Thread.Sleep(1000)
+                                                   System.Web.HttpRuntime.UnloadAppDomain()
+                                               End Sub)
+    End Sub
 
 End Module

@@ -25,7 +25,7 @@ Partial Class login
         If netshell_manager.module_global.service.is_valid_user(Login1.UserName, Login1.Password, "APP_KEY_PLACEHOLDER") Then
             netshell_manager.module_global.netshell_user = Login1.UserName
             netshell_manager.module_global.netshell_password = Login1.Password
-            FormsAuthentication.RedirectFromLoginPage(Login1.UserName, Login1.DisplayRememberMe)
+            FormsAuthentication.RedirectFromLoginPage(Login1.UserName, Login1.RememberMeSet)
         End If
 
         Exit Sub

@@ -66,8 +66,8 @@ Public Class ProfilePagesTests
         Assert.Matches("CheckBoxIsDisableProfile""[^>]*checked", s.Html)
     End Sub
 
-    ' job 9: a new web password is mailed to the sink and signs in; web and mobile profiles are
-    ' removed; "edit" of a mobile profile opens mobile_profile.aspx
+    ' job 9: a new web password is mailed to the sink and replaces the old one; web and mobile profiles
+    ' are removed, a removed web user signs in no more; "edit" of a mobile profile opens mobile_profile.aspx
     <Fact> Public Sub ProfileManagerMailsPasswordAndRemovesProfiles()
         Dim s As WebSession = Admin()
         Dim web As String = "w" & Tag & "@example.com"
@@ -75,16 +75,17 @@ Public Class ProfilePagesTests
         Register(s, "r" & Tag, "mobile")
         s.Get("profile_manager.aspx")
         s.PostBack(Nothing, Link(Seek(s, web), "LinkButtonEdit"))
+        Threading.Thread.Sleep(2500)
         Dim password As String = MailedPassword(web)
-        Dim u As New WebSession(Site)
-        u.Get("login.aspx?ReturnUrl=messenger.aspx")
-        u.PostBack(F(u.FieldName("UserName"), web, u.FieldName("Password"), password, u.FieldName("LoginButton"), "Log In"))
-        Assert.EndsWith("messenger.aspx", u.Url)
+        Assert.True(SignsIn(web, password))
+        Assert.False(SignsIn(web, "abc12345"))
 
         s.Get("profile_manager.aspx")
         s.PostBack(Nothing, Link(Seek(s, web), "LinkButtonRemove"))
+        Threading.Thread.Sleep(2500)
         s.Get("profile_manager.aspx")
         Assert.Null(Seek(s, web))
+        Assert.False(SignsIn(web, password))
 
         s.Get("profile_manager.aspx")
         Pick(s, "DropDownList_Profile_type", "Mobile")
@@ -247,6 +248,13 @@ Public Class ProfilePagesTests
         SitePages.Register(s, "?new_profile=" & kind, name, "abc12345")
         Assert.Contains("new_profile.aspx", s.Url)
     End Sub
+
+    Private Shared Function SignsIn(ByVal user As String, ByVal password As String) As Boolean
+        Dim u As New WebSession(Site)
+        u.Get("login.aspx?ReturnUrl=messenger.aspx")
+        SignIn(u, user, password)
+        Return u.Url.EndsWith("/messenger.aspx")
+    End Function
 
     ''' <summary>Sends text from messenger.aspx and returns the mailbox.</summary>
     Private Shared Function Send(ByVal m As WebSession, ByVal text As String) As String
