@@ -160,7 +160,10 @@ Public Class ServiceGx
                     End If
                 End If
                 ' Saved only when a user was added: Mono rewrites an unchanged section without its <forms> element.
-                If cfgSector.Forms.Credentials.Users.Count > user_count Then cfg.Save(ConfigurationSaveMode.Modified)
+                If cfgSector.Forms.Credentials.Users.Count > user_count Then
+                    cfg.Save(ConfigurationSaveMode.Modified)
+                    default_setting.restart_after_config_save()
+                End If
             End If
             Return True
         Catch ex As Exception
