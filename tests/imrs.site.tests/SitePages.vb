@@ -25,7 +25,11 @@ Friend Module SitePages
         s.Get("register.aspx" & query)
         s.PostBack(F(s.FieldName("TextBox_User_Name"), name, s.FieldName("TextBox_Password"), password,
                      s.FieldName("TextBox_retype_password"), password, s.FieldName("Button_register"), "Register"))
-        ' a web user is saved in web.config and the site restarts a second later: let it, before the next request
-        If Not query.Contains("mobile") Then Threading.Thread.Sleep(2500)
+        If Not query.Contains("mobile") Then AwaitRestart()
+    End Sub
+
+    ''' <summary>A web user saved in web.config restarts the site a second later: lets it, before the next request.</summary>
+    Friend Sub AwaitRestart()
+        Threading.Thread.Sleep(2500)
     End Sub
 End Module
