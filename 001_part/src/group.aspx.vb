@@ -75,7 +75,7 @@ Public Class group
                     End If
                     load_group(key)
                 Else
-                    fill_service("public")
+                    fill_service("Public")
                 End If
             Else
                 key = Request.QueryString("new_group")

@@ -111,6 +111,7 @@ Partial Class group_manager
             ' settings are the latest ones minus this group.
             Me.remove_Group(e.CommandArgument, copyDs)
             Call serviceGx.updateSetting(service_user, service_password, copyDs, service_key(service_user))
+            copyDs.AcceptChanges()
 
             ' Start again from the first page because the group count has just dropped.
             Me.DataGridService.CurrentPageIndex = 0

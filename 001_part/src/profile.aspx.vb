@@ -182,7 +182,7 @@ Partial Class profile
                     groups &= s_i.Value & "~"
                 End If
             Next
-            update_user_profile(login_name, TextBoxUserName.Text, TextBoxAddress.Text, TextBoxPhone.Text, TextBoxFax.Text, TextBoxEmail.Text, TextBoxMobile.Text, groups, DropDownListProfileExpire.SelectedItem.Value, is_disable_profile, is_counter_bound, CLng(DropDownListAllowMessage.SelectedValue), CLng(TextBoxSMSCount.Text))
+            update_user_profile(login_name, TextBoxUserName.Text, TextBoxAddress.Text, TextBoxPhone.Text, TextBoxFax.Text, TextBoxEmail.Text, TextBoxMobile.Text, groups, DropDownListProfileExpire.SelectedItem.Value, is_disable_profile, is_counter_bound, CLng(DropDownListAllowMessage.SelectedValue), CLng(Val(TextBoxSMSCount.Text)))
 
             web_service.updateSetting(service_user(), service_password(), ServiceDs, service_key(service_user()))
 

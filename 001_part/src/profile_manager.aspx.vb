@@ -161,6 +161,7 @@ Public Class profile_manager
                 ElseIf e.CommandName = "remove" Then
                     remove_mobile_profile(e.CommandArgument, ServiceDs)
                     objectService.updateSetting(default_setting.service_user, default_setting.service_password, ServiceDs, default_setting.service_key(default_setting.service_user))
+                    ServiceDs.AcceptChanges()
                     Me.DataGridService.CurrentPageIndex = 0
                 End If
 

@@ -214,7 +214,7 @@ Partial Public Class proposal
                 For i As Integer = 0 To ProposalDs.tbl_proposal.Rows.Count - 1
                     Dim row As ds_proposal.tbl_proposalRow = ProposalDs.tbl_proposal.Rows(ProposalDs.tbl_proposal.Rows.Count - 1 - i)
                     If IsNothing(row) = False Then
-                        If row.proposal_item.Equals(DropDownListItem.SelectedItem.Text) And row.proposal_date_time.ToLongDateString.Equals(DropDownListDate.SelectedItem.Text) Then
+                        If row.proposal_item.Trim.Equals(DropDownListItem.SelectedItem.Text.Trim) And row.proposal_date_time.ToLongDateString.Equals(DropDownListDate.SelectedItem.Text) Then
                             Dim rowtotal As ds_proposal.tbl_proposalRow = ds.tbl_proposal.NewRow
                             rowtotal.ItemArray = row.ItemArray
                             ds.tbl_proposal.Addtbl_proposalRow(rowtotal)
@@ -227,7 +227,7 @@ Partial Public Class proposal
                 For i As Integer = 0 To ProposalDs.tbl_proposal.Rows.Count - 1
                     Dim row As ds_proposal.tbl_proposalRow = ProposalDs.tbl_proposal.Rows(ProposalDs.tbl_proposal.Rows.Count - 1 - i)
                     If IsNothing(row) = False Then
-                        If row.contect_person.Equals(DropDownListUser.SelectedItem.Text) And row.proposal_date_time.ToLongDateString.Equals(DropDownListDate.SelectedItem.Text) Then
+                        If row.contect_person.Trim.Equals(DropDownListUser.SelectedItem.Text.Trim) And row.proposal_date_time.ToLongDateString.Equals(DropDownListDate.SelectedItem.Text) Then
                             Dim rowtotal As ds_proposal.tbl_proposalRow = ds.tbl_proposal.NewRow
                             rowtotal.ItemArray = row.ItemArray
                             ds.tbl_proposal.Addtbl_proposalRow(rowtotal)
@@ -240,7 +240,7 @@ Partial Public Class proposal
                 For i As Integer = 0 To ProposalDs.tbl_proposal.Rows.Count - 1
                     Dim row As ds_proposal.tbl_proposalRow = ProposalDs.tbl_proposal.Rows(ProposalDs.tbl_proposal.Rows.Count - 1 - i)
                     If IsNothing(row) = False Then
-                        If row.contect_person.Equals(DropDownListUser.SelectedItem.Text) And row.proposal_item.Equals(DropDownListItem.SelectedItem.Text) Then
+                        If row.contect_person.Trim.Equals(DropDownListUser.SelectedItem.Text.Trim) And row.proposal_item.Trim.Equals(DropDownListItem.SelectedItem.Text.Trim) Then
                             Dim rowtotal As ds_proposal.tbl_proposalRow = ds.tbl_proposal.NewRow
                             rowtotal.ItemArray = row.ItemArray
                             ds.tbl_proposal.Addtbl_proposalRow(rowtotal)
@@ -253,7 +253,7 @@ Partial Public Class proposal
                 For i As Integer = 0 To ProposalDs.tbl_proposal.Rows.Count - 1
                     Dim row As ds_proposal.tbl_proposalRow = ProposalDs.tbl_proposal.Rows(ProposalDs.tbl_proposal.Rows.Count - 1 - i)
                     If IsNothing(row) = False Then
-                        If row.proposal_item.Equals(DropDownListItem.SelectedItem.Text) And row.contect_person.Equals(DropDownListUser.SelectedItem.Text) And row.proposal_date_time.ToLongDateString.Equals(DropDownListDate.SelectedItem.Text) Then
+                        If row.proposal_item.Trim.Equals(DropDownListItem.SelectedItem.Text.Trim) And row.contect_person.Trim.Equals(DropDownListUser.SelectedItem.Text.Trim) And row.proposal_date_time.ToLongDateString.Equals(DropDownListDate.SelectedItem.Text) Then
                             Dim rowtotal As ds_proposal.tbl_proposalRow = ds.tbl_proposal.NewRow
                             rowtotal.ItemArray = row.ItemArray
                             ds.tbl_proposal.Addtbl_proposalRow(rowtotal)
@@ -339,7 +339,7 @@ Partial Public Class proposal
                     For i As Integer = 0 To ProposalDs.tbl_proposal.Rows.Count - 1
                         Dim row As ds_proposal.tbl_proposalRow = ProposalDs.tbl_proposal.Rows(ProposalDs.tbl_proposal.Rows.Count - 1 - i)
                         If IsNothing(row) = False Then
-                            If row.proposal_item.Equals(DropDownListItem.SelectedItem.Text) Then
+                            If row.proposal_item.Trim.Equals(DropDownListItem.SelectedItem.Text.Trim) Then
                                 Dim rowtotal As ds_proposal.tbl_proposalRow = ds.tbl_proposal.NewRow
                                 rowtotal.ItemArray = row.ItemArray
                                 ds.tbl_proposal.Addtbl_proposalRow(rowtotal)
@@ -352,7 +352,7 @@ Partial Public Class proposal
                     For i As Integer = 0 To ProposalDs.tbl_proposal.Rows.Count - 1
                         Dim row As ds_proposal.tbl_proposalRow = ProposalDs.tbl_proposal.Rows(ProposalDs.tbl_proposal.Rows.Count - 1 - i)
                         If IsNothing(row) = False Then
-                            If row.contect_person.Equals(DropDownListUser.SelectedItem.Text) Then
+                            If row.contect_person.Trim.Equals(DropDownListUser.SelectedItem.Text.Trim) Then
                                 Dim rowtotal As ds_proposal.tbl_proposalRow = ds.tbl_proposal.NewRow
                                 rowtotal.ItemArray = row.ItemArray
                                 ds.tbl_proposal.Addtbl_proposalRow(rowtotal)
@@ -365,7 +365,7 @@ Partial Public Class proposal
                     For i As Integer = 0 To ProposalDs.tbl_proposal.Rows.Count - 1
                         Dim row As ds_proposal.tbl_proposalRow = ProposalDs.tbl_proposal.Rows(ProposalDs.tbl_proposal.Rows.Count - 1 - i)
                         If IsNothing(row) = False Then
-                            If row.proposal_item.Equals(DropDownListItem.SelectedItem.Text) And row.proposal_date_time.ToLongDateString.Equals(DropDownListDate.SelectedItem.Text) Then
+                            If row.proposal_item.Trim.Equals(DropDownListItem.SelectedItem.Text.Trim) And row.proposal_date_time.ToLongDateString.Equals(DropDownListDate.SelectedItem.Text) Then
                                 Dim rowtotal As ds_proposal.tbl_proposalRow = ds.tbl_proposal.NewRow
                                 rowtotal.ItemArray = row.ItemArray
                                 ds.tbl_proposal.Addtbl_proposalRow(rowtotal)
@@ -378,7 +378,7 @@ Partial Public Class proposal
                     For i As Integer = 0 To ProposalDs.tbl_proposal.Rows.Count - 1
                         Dim row As ds_proposal.tbl_proposalRow = ProposalDs.tbl_proposal.Rows(ProposalDs.tbl_proposal.Rows.Count - 1 - i)
                         If IsNothing(row) = False Then
-                            If row.contect_person.Equals(DropDownListUser.SelectedItem.Text) And row.proposal_date_time.ToLongDateString.Equals(DropDownListDate.SelectedItem.Text) Then
+                            If row.contect_person.Trim.Equals(DropDownListUser.SelectedItem.Text.Trim) And row.proposal_date_time.ToLongDateString.Equals(DropDownListDate.SelectedItem.Text) Then
                                 Dim rowtotal As ds_proposal.tbl_proposalRow = ds.tbl_proposal.NewRow
                                 rowtotal.ItemArray = row.ItemArray
                                 ds.tbl_proposal.Addtbl_proposalRow(rowtotal)
@@ -391,7 +391,7 @@ Partial Public Class proposal
                     For i As Integer = 0 To ProposalDs.tbl_proposal.Rows.Count - 1
                         Dim row As ds_proposal.tbl_proposalRow = ProposalDs.tbl_proposal.Rows(ProposalDs.tbl_proposal.Rows.Count - 1 - i)
                         If IsNothing(row) = False Then
-                            If row.contect_person.Equals(DropDownListUser.SelectedItem.Text) And row.proposal_item.Equals(DropDownListItem.SelectedItem.Text) Then
+                            If row.contect_person.Trim.Equals(DropDownListUser.SelectedItem.Text.Trim) And row.proposal_item.Trim.Equals(DropDownListItem.SelectedItem.Text.Trim) Then
                                 Dim rowtotal As ds_proposal.tbl_proposalRow = ds.tbl_proposal.NewRow
                                 rowtotal.ItemArray = row.ItemArray
                                 ds.tbl_proposal.Addtbl_proposalRow(rowtotal)
@@ -404,7 +404,7 @@ Partial Public Class proposal
                     For i As Integer = 0 To ProposalDs.tbl_proposal.Rows.Count - 1
                         Dim row As ds_proposal.tbl_proposalRow = ProposalDs.tbl_proposal.Rows(ProposalDs.tbl_proposal.Rows.Count - 1 - i)
                         If IsNothing(row) = False Then
-                            If row.proposal_item.Equals(DropDownListItem.SelectedItem.Text) And row.contect_person.Equals(DropDownListUser.SelectedItem.Text) And row.proposal_date_time.ToLongDateString.Equals(DropDownListDate.SelectedItem.Text) Then
+                            If row.proposal_item.Trim.Equals(DropDownListItem.SelectedItem.Text.Trim) And row.contect_person.Trim.Equals(DropDownListUser.SelectedItem.Text.Trim) And row.proposal_date_time.ToLongDateString.Equals(DropDownListDate.SelectedItem.Text) Then
                                 Dim rowtotal As ds_proposal.tbl_proposalRow = ds.tbl_proposal.NewRow
                                 rowtotal.ItemArray = row.ItemArray
                                 ds.tbl_proposal.Addtbl_proposalRow(rowtotal)

@@ -152,7 +152,7 @@ Public Class register
 
             End If
         Catch ex As Exception
-
+            Me.Label_message.Text = "user '" + Me.TextBox_User_Name.Text + "' is not registered"
         End Try
 
     End Sub

@@ -289,6 +289,7 @@ Partial Class _service
                     TextBox_Keyword_mobile_number.Text = rw.keyword_number
                     Dim rws As ds_service.tbl_forward_brodcast_serviceRow = service_ds.tbl_forward_brodcast_service.FindByservice_rule(key)
                     If Not IsNothing(rws) Then
+                        ChklstGroups.ClearSelection()
                         Dim li_type As ListItem = RadioButtonListForward_Type.Items.FindByValue(rws.forward_type)
                         If Not IsNothing(li_type) Then
                             li_type.Selected = True
@@ -467,16 +468,18 @@ Partial Class _service
                 disable = "false"
             End If
 
+            ' A save that fails returns Nothing, and the half-changed rows are then not stored.
+            Dim saved As Boolean = True
             If DropDownList_Service_Type.SelectedItem.Value.Equals("General") Then
-                save_general_service(service_rule, TextBox_Service_Name.Text, "Keyword", TextBox_KeywordV1.Text, _
+                saved = save_general_service(service_rule, TextBox_Service_Name.Text, "Keyword", TextBox_KeywordV1.Text, _
                 TextBox_Return_Message.Text, RadioButtonListLogin.SelectedItem.Value, disable, TextBox_description.Text, TextBox_Category.Text)
 
             ElseIf DropDownList_Service_Type.SelectedItem.Value.Equals("Proposal") Then
-                save_proposal_service(service_rule, TextBox_Service_Name.Text, "Keyword", TextBox_KeywordV3.Text, _
+                saved = save_proposal_service(service_rule, TextBox_Service_Name.Text, "Keyword", TextBox_KeywordV3.Text, _
                 RadioButtonListLogin.SelectedItem.Value, disable, _
                 RadioButtonList_Proposal_Type.SelectedItem.Value, TextBox_Item_name.Text, TextBox_Current_rate.Text, TextBox_description.Text, TextBox_Category.Text)
             ElseIf DropDownList_Service_Type.SelectedItem.Value.Equals("Request") Then
-                save_request_service(service_rule, TextBox_Service_Name.Text, "Keyword", TextBox_KeywordV2.Text, DropDownList_Server_Address_by.SelectedItem.Value, TextBox_Server_Address.Text, TextBox_Server_Port.Text, _
+                saved = save_request_service(service_rule, TextBox_Service_Name.Text, "Keyword", TextBox_KeywordV2.Text, DropDownList_Server_Address_by.SelectedItem.Value, TextBox_Server_Address.Text, TextBox_Server_Port.Text, _
                                      RadioButtonListLogin.SelectedItem.Value, disable, TextBox_Service_User.Text, TextBox_Service_User_Password.Text, TextBox_description.Text, TextBox_Category.Text)
 
             ElseIf DropDownList_Service_Type.SelectedItem.Value.Equals("Broadcast/Forward") Then '---------- FOuard
@@ -496,7 +499,7 @@ Partial Class _service
                         End If
                     Next
                 End If
-                save_forward_broadcast_service(service_rule, TextBox_Service_Name.Text, _
+                saved = save_forward_broadcast_service(service_rule, TextBox_Service_Name.Text, _
                 RadioButtonList_Keyword_Number.SelectedItem.Value, TextBox_Keyword_mobile_number.Text, _
                 RadioButtonListForward_Type.SelectedItem.Value, Forward, RadioButtonListLogin.SelectedItem.Value, _
                 disable, TextBox_description.Text, TextBox_Category.Text)
@@ -504,7 +507,7 @@ Partial Class _service
 
             ' The whole dataset, with the row added or changed above, goes back to the store in
             ' one call.
-            web_service.updateSetting(default_setting.service_user(), default_setting.service_password(), service_ds, default_setting.service_key(default_setting.service_user()))
+            If saved Then web_service.updateSetting(default_setting.service_user(), default_setting.service_password(), service_ds, default_setting.service_key(default_setting.service_user()))
             DropDownList_Service_Rule.Visible = True
             select_control(DropDownList_Service_Type.SelectedItem.Value)
 
@@ -537,7 +540,7 @@ Partial Class _service
                 ByVal is_login_required As String, ByVal is_disable_service As String, _
                 ByVal description As String, Optional ByVal category As String = "Genral")
         ' Any error jumps to err_handel and the function returns Nothing instead of True.
-        ' ButtonUpdate_Click does not read the result and calls updateSetting either way.
+        ' ButtonUpdate_Click then leaves the store unchanged.
         On Error GoTo err_handel
         ' Lookups use the full "General;N" key, while service_rule arrives as the bare suffix N.
         Dim serv As ds_service.tbl_serviceRow = service_ds.tbl_service.FindByservice_rule("General;" & service_rule)

@@ -63,6 +63,7 @@ Partial Class manager_service
             remove_service(e.CommandArgument, retorno)
             ' The whole dataset is sent back, not just the removed rule.
             web_service.updateSetting(service_user, service_password, retorno, service_key(service_user))
+            retorno.AcceptChanges()
             ' The list has just shrunk, so the current page may no longer exist; go back to the
             ' first page.
             DataGridService.CurrentPageIndex = 0

@@ -53,21 +53,37 @@ Public Class AdminPagesTests
         Next
     End Sub
 
-    ' job 3: Broadcast/Forward targets, the group list among them
+    ' job 3: Broadcast/Forward targets, the group list among them; another group rule shows its own groups
     <Fact> Public Sub ServiceSavesForwardTargets()
         Dim s As WebSession = Admin()
         s.Get("group.aspx?new_group=public")
         s.PostBack(F(s.FieldName("TextBoxGroupName"), "grp" & Tag, s.FieldName("ButtonUpdate"), "Add Group"))
+        Dim other As String = AddService(s, "forward", "fo" & Tag)
+        s.PostBack(F(s.FieldName("RadioButtonListForward_Type"), "Group"), s.FieldName("RadioButtonListForward_Type") & "$1")
+        s.PostBack(F(s.FieldName("ButtonUpdate"), "Update Service"))
         Dim rule As String = AddService(s, "forward", "fw" & Tag)
         s.PostBack(F(s.FieldName("RadioButtonListForward_Type"), "Group"), s.FieldName("RadioButtonListForward_Type") & "$1")
         Dim box As Match = Regex.Match(s.Html, "name=""([^""]*ChklstGroups\$\d+)"" value=""([^""]*;grp" & Tag & ")""")
         s.PostBack(F(box.Groups(1).Value, box.Groups(2).Value, s.FieldName("ButtonUpdate"), "Update Service"))
         s.Get("service.aspx?service_rule=" & rule)
         Assert.Contains("checked=""checked"" value=""" & box.Groups(2).Value & """", s.Html)
+        s.PostBack(F(s.FieldName("DropDownList_Service_Rule"), Number(other).ToString), s.FieldName("DropDownList_Service_Rule"))
+        Assert.Contains("value=""fo" & Tag & """", s.Html)
+        Assert.DoesNotContain("checked=""checked"" value=""" & box.Groups(2).Value & """", s.Html)
+        s.Get("service.aspx?service_rule=" & rule)
         s.PostBack(F(s.FieldName("RadioButtonListForward_Type"), "Mobile Number"), s.FieldName("RadioButtonListForward_Type") & "$3")
         s.PostBack(F(s.FieldName("TextBox_mobile_number_mv_mobile"), "0300" & Tag, s.FieldName("ButtonUpdate"), "Update Service"))
         s.Get("service.aspx?service_rule=" & rule)
         Assert.Contains("value=""0300" & Tag & """", s.Html)
+    End Sub
+
+    ' an update that fails on a rate that is not a number leaves the stored service as it was
+    <Fact> Public Sub ServiceKeepsTheStoredRuleWhenAnUpdateFails()
+        Dim s As WebSession = Admin()
+        Dim rule As String = AddService(s, "proposal", "ok" & Tag)
+        s.PostBack(F(s.FieldName("TextBox_Service_Name"), "bad" & Tag, s.FieldName("TextBox_Current_rate"), "ten", s.FieldName("ButtonUpdate"), "Update Service"))
+        s.Get("service.aspx?service_rule=" & rule)
+        Assert.Contains("value=""ok" & Tag & """", s.Html)
     End Sub
 
     ' rule numbers count on per type: the largest of that type plus one

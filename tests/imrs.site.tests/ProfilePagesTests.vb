@@ -64,6 +64,9 @@ Public Class ProfilePagesTests
         Assert.Contains("value=""3""", s.Html)
         Assert.Contains("checked=""checked"" value=""" & value & """", s.Html)
         Assert.Matches("CheckBoxIsDisableProfile""[^>]*checked", s.Html)
+        ' an empty SMS count is saved as 0
+        s.PostBack(F(s.FieldName("TextBoxSMSCount"), "", s.FieldName("ButtonUpdate"), "Update Profile"))
+        Assert.Matches("value=""0"" name=""[^""]*TextBoxSMSCount""", s.Html)
     End Sub
 
     ' job 9: a new web password is mailed to the sink and replaces the old one; web and mobile profiles
@@ -180,6 +183,22 @@ Public Class ProfilePagesTests
         Pick(s, "DropDownListItem", "Q" & Tag)
         Assert.Contains("Q" & Tag & "</td><td>7", s.Html)
         Assert.DoesNotContain("K" & Tag & "</td>", s.Html)
+    End Sub
+
+    ' an item stored with padding is found by each filter mix and on the next page
+    <Fact> Public Sub ProposalFiltersMatchAPaddedItem()
+        Dim s As WebSession = Admin()
+        AddService(s, "proposal", "z" & Tag, "false", " Z" & Tag & " ")
+        Dim m As New WebSession(Site)
+        For i As Integer = 1 To 11
+            Send(m, "z" & Tag & " " & i)
+        Next
+        s.Get("proposal.aspx")
+        Pick(s, "DropDownListItem", "Z" & Tag)
+        s.PostBack(Nothing, NextPage(s.Html))
+        Assert.Contains("Z" & Tag & " </td><td>1</td>", s.Html)
+        Pick(s, "DropDownListDate", Now.ToLongDateString)
+        Assert.Equal(10, Regex.Matches(s.Html, "Z" & Tag & " </td>").Count)
     End Sub
 
 #Region "helpers"
