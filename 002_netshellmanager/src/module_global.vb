@@ -6,21 +6,22 @@ Public Module module_global
     Public _password As String = ""
     Public service As New ServiceNeXT()
 
+    ' The signed-in account is kept in the visitor's session, so each visitor works with their own.
     Public Property netshell_user() As Object
         Get
-            Return _user
+            Return System.Web.HttpContext.Current.Session("netshell_user") & ""
         End Get
         Set(ByVal value As Object)
-            _user = CStr(value)
+            System.Web.HttpContext.Current.Session("netshell_user") = CStr(value)
         End Set
     End Property
 
     Public Property netshell_password() As Object
         Get
-            Return _password
+            Return System.Web.HttpContext.Current.Session("netshell_password") & ""
         End Get
         Set(ByVal value As Object)
-            _password = CStr(value)
+            System.Web.HttpContext.Current.Session("netshell_password") = CStr(value)
         End Set
     End Property
 
@@ -30,7 +31,7 @@ Public Module module_global
         ' the default is user@netshell
         ' operatore operator@netshell
         ' system has administrator access also if is a daemon
-        If _user.Trim.Equals("system@netshell") Or _user.Trim.Equals("default@netshell") Then
+        If netshell_user.Trim.Equals("system@netshell") Or netshell_user.Trim.Equals("default@netshell") Then
             isAdministrator = True
         End If
 

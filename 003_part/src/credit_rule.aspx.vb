@@ -113,7 +113,7 @@ Public Class credit_rule
 ErrorHandler:
         ' Mono's On Error also takes the ThreadAbortException of a Response.Redirect above: end the response as the redirect meant.
         If TypeOf Err.GetException() Is System.Threading.ThreadAbortException Then Response.End()
-        Response.Redirect("error.aspx?description=" & Err.Description & "&url=" & Request.Url.ToString())
+        Response.Redirect("error.aspx?description=" & Server.UrlEncode(Err.Description) & "&url=" & Server.UrlEncode(Request.Url.ToString()))
 
     End Sub
 
@@ -228,7 +228,7 @@ ErrorHandler:
 
         Exit Sub
 ErrorHandler:
-        Response.Redirect("error.aspx?description=" & Err.Description & "&url=" & Request.Url.ToString())
+        Response.Redirect("error.aspx?description=" & Server.UrlEncode(Err.Description) & "&url=" & Server.UrlEncode(Request.Url.ToString()))
 
     End Sub
 End Class

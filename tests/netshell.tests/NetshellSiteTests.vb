@@ -7,8 +7,8 @@ Imports Xunit
 
 ''' <summary>
 ''' The NetShell manager site as served (NETSHELL_URL) against the running gateway stand-in, driven
-''' like a browser. The site keeps the signed-in account in one place for every visitor
-''' (module_global), so the tests of this class run one after another.
+''' like a browser. The tests of this class share the gateway's accounts and rules, so they run one
+''' after another.
 ''' </summary>
 Public Class NetshellSiteTests
     Private Shared ReadOnly Base As String = If(Environment.GetEnvironmentVariable("NETSHELL_URL"), "http://127.0.0.1:8081/")
@@ -164,6 +164,18 @@ Public Class NetshellSiteTests
         Assert.Matches("id=""ctl00_Menu4"" class=""aspNetDisabled""", s.Html)
         s.Get("report.aspx")
         Assert.Equal("NETSHELL MANAGER | REPORTS", Heading(s))
+    End Sub
+
+    <Fact>
+    Public Sub EachVisitor_KeepsTheAccountTheySignedInWith()
+        Dim adminSession As WebSession = SignIn(ADMIN, ADMIN_PASSWORD)
+        Dim testerSession As WebSession = SignIn(TESTER, TESTER_PASSWORD)
+        adminSession.Get("default.aspx")
+        Assert.Contains("account system@netshell,", adminSession.Html)
+        adminSession.Get("blocked_rule_management.aspx")
+        Assert.EndsWith("/blocked_rule_management.aspx", adminSession.Url)
+        testerSession.Get("default.aspx")
+        Assert.Contains("account operator@netshell,", testerSession.Html)
     End Sub
 
     <Fact>
