@@ -54,16 +54,17 @@ Public Class FormGroup : Inherits DevComponents.DotNetBar.Office2007Form
         If fold Is Nothing Then
             Exit Sub
         End If
-        Dim item As Outlook.ContactItem = CType(fold.Items.GetFirst, Outlook.ContactItem)
+        Dim item As Outlook.ContactItem = TryCast(fold.Items.GetFirst, Outlook.ContactItem)
         Dim GroupArr As String()
         Dim temGroupstr As String
         Dim i As Integer
         Dim k As Integer
-        ' Outlook collections are 1-based. Any error, such as an item that is not a ContactItem
-        ' failing the cast, jumps to loi and ends the scan with the categories found so far.
+        ' Outlook collections are 1-based. An item that is not a ContactItem, such as a
+        ' distribution list, is passed over; any error jumps to loi and ends the scan with the
+        ' categories found so far.
         For i = 1 To fold.Items.Count
-            item = CType(fold.Items.Item(i), Outlook.ContactItem)
-            If Not IsNothing(item.Categories) Then
+            item = TryCast(fold.Items.Item(i), Outlook.ContactItem)
+            If Not IsNothing(item) AndAlso Not IsNothing(item.Categories) Then
                 temGroupstr = item.Categories
                 GroupArr = temGroupstr.Split(",")
                 If GroupArr.Length > 0 Then
@@ -113,10 +114,11 @@ loi:
         End If
         For i = 0 To CheckedListBox1.CheckedItems.Count - 1
             strGroup = CheckedListBox1.CheckedItems(i)
-            item = CType(fold.Items.GetFirst, Outlook.ContactItem)
+            item = TryCast(fold.Items.GetFirst, Outlook.ContactItem)
             For k = 1 To fold.Items.Count
-                item = CType(fold.Items.Item(k), Outlook.ContactItem)
-                If Not IsNothing(item.Categories) And Not IsNothing(item.MobileTelephoneNumber) Then
+                ' Items that are not contacts, and contacts with no mobile number, are passed over.
+                item = TryCast(fold.Items.Item(k), Outlook.ContactItem)
+                If Not IsNothing(item) AndAlso Not IsNothing(item.Categories) AndAlso item.MobileTelephoneNumber <> "" Then
                     temGroupstr = item.Categories
                     GroupArr = temGroupstr.Split(",")
                     If GroupArr.Length > 0 Then

@@ -107,16 +107,18 @@ On Error GoTo ErrorHandler
         End If
 
         Dim objContactItem As ContactItem
-        objContactItem = objfolder.Items.GetFirst
+        objContactItem = TryCast(objfolder.Items.GetFirst, ContactItem)
 
         Dim numbers As String
 
-        objContactItem = objfolder.Items.GetFirst
+        objContactItem = TryCast(objfolder.Items.GetFirst, ContactItem)
 
         ' add detail
         For x = 1 To objfolder.Items.Count
-            objContactItem = objfolder.Items.Item(x)
-            If Not IsNothing(objContactItem.MobileTelephoneNumber) Then
+            ' Items that are not contacts, such as distribution lists, and contacts with no mobile
+            ' number are passed over.
+            objContactItem = TryCast(objfolder.Items.Item(x), ContactItem)
+            If Not IsNothing(objContactItem) AndAlso objContactItem.MobileTelephoneNumber <> "" Then
 
                 numbers = objContactItem.MobileTelephoneNumber
                 numbers = Me.ConvertNumber(numbers)

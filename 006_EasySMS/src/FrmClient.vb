@@ -102,10 +102,10 @@ L0:
                         str_responce = starlink_server.Send(txtOrig.Text, mobile_num, txtSMS.Text, starlink_user, starlink_password, CheckBoxXDeliveryReport.Checked.ToString, CheckBoxXFlashSMS.Checked.ToString, False)
                         ' A reply counts as a failure only when it starts with "Error:"; any other
                         ' reply counts as sent.
-                        If Not str_responce.Substring(0, 6).Equals("Error:") Then
+                        If Not str_responce.StartsWith("Error:") Then
                             ' ctr is never reset, so it totals the messages sent since the form
                             ' opened. Timer1 shows it in the status bar.
-                            ctr = ctr + 1
+                            Interlocked.Increment(ctr)
                         Else
                             ' When OnErrorRoute is set, the other gateway is tried once. Only its
                             ' reply is logged, because it overwrites the first one.
@@ -121,8 +121,8 @@ L0:
                                 End If
 
                                 str_responce = netshell_server.send(txtOrig.Text, mobile_num, pdu_text, netshell_user, netshell_password, CheckBoxXDeliveryReport.Checked.ToString)
-                                If Not str_responce.Substring(0, 6).Equals("Error:") Then
-                                    ctr = ctr + 1
+                                If Not str_responce.StartsWith("Error:") Then
+                                    Interlocked.Increment(ctr)
                                 End If
                             End If
                         End If
@@ -164,14 +164,14 @@ L0:
                             pdu_text = text_message.ToString()
                         End If
                         str_responce = netshell_server.send(txtOrig.Text, mobile_num, pdu_text, netshell_user, netshell_password, CheckBoxXDeliveryReport.Checked.ToString)
-                        If Not str_responce.Substring(0, 6).Equals("Error:") Then
-                            ctr = ctr + 1
+                        If Not str_responce.StartsWith("Error:") Then
+                            Interlocked.Increment(ctr)
                         Else
                             If OnErrorRoute Then
                                 Dim starlink_server As New service.starlink.ServiceNeXT
                                 str_responce = starlink_server.Send(txtOrig.Text, mobile_num, txtSMS.Text, starlink_user, starlink_password, CheckBoxXDeliveryReport.Checked.ToString, CheckBoxXFlashSMS.Checked.ToString, False)
-                                If Not str_responce.Substring(0, 6).Equals("Error:") Then
-                                    ctr = ctr + 1
+                                If Not str_responce.StartsWith("Error:") Then
+                                    Interlocked.Increment(ctr)
                                 End If
                             End If
                         End If
@@ -193,8 +193,8 @@ L0:
 
     Public Sub add_log(ByVal type As String, ByVal msg As String)
         ' A reply prefixed "Error:" is relabelled as type Error and has the prefix removed. This
-        ' happens before the Invoke, so the re-entered call does not strip it again.
-        If msg.Substring(0, 6).Equals("Error:") Then
+        ' happens before the Invoke; the re-entered call checks the stripped text again.
+        If msg.StartsWith("Error:") Then
             type = "Error"
             msg = msg.Substring(6).Trim
         End If

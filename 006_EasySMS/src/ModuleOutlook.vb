@@ -261,6 +261,7 @@ pending:
                 End If
             End If
             lk.ReleaseReaderLock()
+            load_user_setting = True
         Else
             Thread.SpinWait(10)
             GoTo pending

@@ -104,14 +104,16 @@ l0:
         print_log("Error", Err.Description)
     End Sub
     Public Sub print_log(ByVal type As String, ByVal msg As String)
-        ' msg must be at least six characters long, or Substring throws. A reply starting "Error:"
-        ' is relabelled, e.g. "Error: timeout" becomes "Error : timeout".
-        If msg.Substring(0, 6).Equals("Error:") Then
+        ' A reply starting "Error:" is relabelled, e.g. "Error: timeout" becomes "Error : timeout".
+        If msg.StartsWith("Error:") Then
             type = "Error"
             msg = msg.Substring(6).Trim
         End If
-        ' E.g. type "NetShell" and msg "250" append "NetShell : 250" and a line break.
-        bstr += type + " : " + msg + vbCrLf
+        ' E.g. type "NetShell" and msg "250" append "NetShell : 250" and a line break. Both
+        ' gateway threads append here, one at a time.
+        SyncLock Me
+            bstr += type + " : " + msg + vbCrLf
+        End SyncLock
     End Sub
 
     Private Sub ButtonChangePassword_Click(ByVal sender As System.Object, ByVal e As Microsoft.Office.Tools.Ribbon.RibbonControlEventArgs) Handles ButtonChangePassword.Click

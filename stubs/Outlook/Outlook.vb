@@ -2,7 +2,8 @@
 ' the ribbon designer names (Microsoft.Office.Core.RibbonControlSize): the members EasySMS calls.
 ' The profile holds one store, "Personal Folders", with the folders Contacts and Notes. Contacts are
 ' read from a tab-separated file (first line a header; columns FirstName, MiddleName, LastName,
-' MobileTelephoneNumber, Categories); a saved note is written as a text file into a notes folder.
+' MobileTelephoneNumber, Categories, then an optional MessageClass, where IPM.DistList makes the line
+' a distribution list); a saved note is written as a text file into a notes folder.
 Imports System.IO
 
 Namespace Microsoft.Office.Core
@@ -63,11 +64,13 @@ Namespace Microsoft.Office.Interop.Outlook
             Dim lines() As String = File.ReadAllLines(contactsFile)
             For i As Integer = 1 To lines.Length - 1
                 If lines(i).Trim.Length = 0 Then Continue For
-                Dim f() As String = (lines(i) & vbTab & vbTab & vbTab & vbTab).Split(ControlChars.Tab)
+                Dim f() As String = (lines(i) & vbTab & vbTab & vbTab & vbTab & vbTab).Split(ControlChars.Tab)
+                If f(5) = "IPM.DistList" Then _contacts.Items.Add(New DistListItem) : Continue For
                 Dim c As New ContactItem
+                ' as in Outlook, a field left empty reads as ""
                 c.FirstName = f(0) : c.MiddleName = f(1) : c.LastName = f(2)
-                c.MobileTelephoneNumber = If(f(3) = "", Nothing, f(3))
-                c.Categories = If(f(4) = "", Nothing, f(4))
+                c.MobileTelephoneNumber = f(3)
+                c.Categories = f(4)
                 _contacts.Items.Add(c)
             Next
         End Sub
@@ -138,6 +141,10 @@ Namespace Microsoft.Office.Interop.Outlook
         Public Property LastName As String
         Public Property MobileTelephoneNumber As String
         Public Property Categories As String
+    End Class
+
+    ''' <summary>A distribution list, which a contacts folder holds beside its contacts.</summary>
+    Public Class DistListItem
     End Class
 
     Public Class NoteItem

@@ -21,7 +21,8 @@ Public Class AddInFixture
         ' LocalApplicationData, where the add-in keeps config.xml
         Environment.SetEnvironmentVariable("XDG_DATA_HOME", home)
         Dim contacts As String = Path.Combine(home, "contacts.txt")
-        File.WriteAllText(contacts, "FirstName" & vbTab & "MiddleName" & vbTab & "LastName" & vbTab & "MobileTelephoneNumber" & vbTab & "Categories" & vbLf &
+        File.WriteAllText(contacts, "FirstName" & vbTab & "MiddleName" & vbTab & "LastName" & vbTab & "MobileTelephoneNumber" & vbTab & "Categories" & vbTab & "MessageClass" & vbLf &
+                          "Friends" & vbTab & vbTab & vbTab & vbTab & "Family" & vbTab & "IPM.DistList" & vbLf &
                           "Nadia" & vbTab & "K." & vbTab & "Shah" & vbTab & "0300 111 0001" & vbTab & "NetShell, Work" & vbLf &
                           "Sara" & vbTab & vbTab & "Malik" & vbTab & "0333 555-0105" & vbTab & "Family" & vbLf &
                           "Bilal" & vbTab & vbTab & "Ahmed" & vbTab & vbTab & "Work" & vbLf)

@@ -41,6 +41,7 @@ Public Class JobTests
                 Drive(Of FormGroup)(Sub() c.ButtonXInsertGroups.PerformClick(),
                     Sub(g)
                         Assert.Equal(New String() {"NetShell", "Work", "Family"}, g.CheckedListBox1.Items.Cast(Of String).ToArray())
+                        g.CheckedListBox1.SetItemChecked(1, True)
                         g.CheckedListBox1.SetItemChecked(2, True)
                     End Sub)
                 Assert.Equal("Nadia K. Shah : 03001110001" & vbCrLf & "Sara Malik : 0333555" & "0105", c.txtMobile.Text)

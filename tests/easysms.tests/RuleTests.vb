@@ -96,6 +96,19 @@ Public Class RuleTests
     End Sub
 
     <Fact>
+    Public Sub ShortGatewayReplies_AreLoggedAndShownAsTheyCome()
+        Using c As New FrmClient
+            c.add_log("Server", "OK")
+            c.add_log("Server", "Error: busy")
+            Assert.Contains(" : Server" & vbLf & "OK" & vbLf, Lines(c.ListBox1))
+            Assert.Contains(" : Error" & vbLf & "busy" & vbLf, Lines(c.ListBox1))
+        End Using
+        Dim r As RibbonXaddIn = CType(Ribbon, RibbonXaddIn)
+        r.print_log("NetShell", "250")
+        Assert.Equal("NetShell : 250" & vbCrLf, GetType(RibbonXaddIn).GetField("bstr", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(r))
+    End Sub
+
+    <Fact>
     Public Sub Settings_LoadBlankPasswordsAndTheDefaultGateway()
         ModuleOutlook.load_user_setting()
         Assert.Equal(NETSHELL_PASSWORD, ModuleOutlook.netshell_password)
