@@ -35,7 +35,7 @@ Public Class ServiceGx
 
                 Dim q As Queue = _service.getMessage(packectDATA)
                 If q.Count > 0 Then
-                    Dim msgArray(q.Count) As messageProtocol.message
+                    Dim msgArray(q.Count - 1) As messageProtocol.message
                     Dim I As Long = 0
                     Do
                         If q.Count > 0 Then
@@ -48,6 +48,7 @@ Public Class ServiceGx
                             Exit Do
                         End If
                     Loop
+                    ReDim Preserve msgArray(CInt(I) - 1)
                     Return msgArray
                 End If
 

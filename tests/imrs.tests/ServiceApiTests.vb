@@ -82,7 +82,7 @@ Public Class ServiceApiTests
         msg.messageType = "text/request"
         msg.sourceAddress = from
         Dim answers As message() = api.getMessage(U, P, msg.Pack, K)
-        Return If(answers, {}).Where(Function(m) m IsNot Nothing).ToList
+        Return If(answers, {}).ToList
     End Function
 
     Private Function Reply(ByVal text As String, Optional ByVal from As String = "127.0.0.1@messenger") As String
