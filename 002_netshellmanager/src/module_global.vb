@@ -2,8 +2,6 @@ Imports Microsoft.VisualBasic
 Imports service.netshell
 Public Module module_global
 
-    Public _user As String = ""
-    Public _password As String = ""
     Public service As New ServiceNeXT()
 
     ' The signed-in account is kept in the visitor's session, so each visitor works with their own.
