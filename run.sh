@@ -20,7 +20,7 @@ install() {
   fi
   command install -m 755 tools/vbnc /usr/local/bin/vbnc
   mkdir -p "/Welranix Software/EasySMS Outlook"
-  cp -f 006_EasySMS/install/* "/Welranix Software/EasySMS Outlook/" 2>/dev/null || true
+  cp -f EasySMS/install/* "/Welranix Software/EasySMS Outlook/" 2>/dev/null || true
 }
 
 # deploy SITE PART... : markup of each part's src/ and the bin/ of each part's build into out/SITE
@@ -43,8 +43,8 @@ build() {
 }
 
 deploy_all() {
-  deploy imrs 001_part/src 004_part/src 002_netshellmanager/src
-  deploy netshell 003_part/src 005_part/src 002_netshellmanager/src
+  deploy imrs imrs_site/src imrs_site_master/src netshell_manager/src
+  deploy netshell netshell_site/src netshell_site_master/src netshell_manager/src
   rm -f "$OUT/netshell/service-api.asmx"
 }
 
