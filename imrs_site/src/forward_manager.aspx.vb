@@ -68,10 +68,10 @@ Public Class forward_manager
                 If Not IsNothing(row) Then
 
                     If row.service_type.Equals("General") Or row.service_type.Equals("Proposal") Then
-                        Dim st As New ListItem
-                        st.Text = row.service_rule + ";" + row.service_name
-                        st.Value = row.service_rule
-                        DropDownListServiceRule.Items.Add(st)
+                        Dim item As New ListItem
+                        item.Text = row.service_rule + ";" + row.service_name
+                        item.Value = row.service_rule
+                        DropDownListServiceRule.Items.Add(item)
                     End If
 
                 End If
@@ -153,30 +153,30 @@ Public Class forward_manager
     Private Sub ButtonUpdate_Click(ByVal sender As Object, ByVal e As EventArgs) Handles ButtonUpdate.Click
         If DropDownListServiceRule.SelectedIndex > -1 Then
             Dim rule As String = DropDownListServiceRule.SelectedItem.Value
-            Dim is_time_bound, disable_forward, is_groups As String
+            Dim forward_rule, disable_forward, groups As String
             If CheckBoxIsDisableAutoForward.Checked Then
                 disable_forward = "true"
             Else
                 disable_forward = "false"
             End If
 
-            is_time_bound = ""
-            is_groups = ""
+            forward_rule = ""
+            groups = ""
 
             Dim Litem As ListItem
             For Each Litem In CheckBoxListGroups.Items
                 If Litem.Selected Then
-                    is_groups = is_groups + Litem.Value + "~"
+                    groups = groups + Litem.Value + "~"
                 End If
             Next
 
             If RadioButtonListTimeBound.SelectedIndex > -1 And DropDownListForwardRule.SelectedIndex > -1 Then
-                is_time_bound = DropDownListForwardRule.SelectedItem.Value + ";" + RadioButtonListTimeBound.SelectedItem.Value
+                forward_rule = DropDownListForwardRule.SelectedItem.Value + ";" + RadioButtonListTimeBound.SelectedItem.Value
             Else
-                is_time_bound = "0;0"
+                forward_rule = "0;0"
             End If
 
-            update_service(rule, disable_forward, is_time_bound, is_groups)
+            update_service(rule, disable_forward, forward_rule, groups)
 
             web_service.updateSetting(default_setting.service_user(), default_setting.service_password(), ServiceDs, default_setting.service_key(default_setting.service_user()))
 

@@ -139,7 +139,6 @@ Public Class group
                             If row.keyword_number_by.Equals("Keyword") Then
                                 If IsNothing(CheckBoxList_Service.Items.FindByValue(row.service_rule & ";" & row.service_name)) Then
                                     Dim item1 As New ListItem
-                                    item1 = New ListItem
                                     item1.Text = row.service_rule & ";" & row.service_name
                                     item1.Value = row.service_rule & ";" & row.service_name
                                     CheckBoxList_Service.Items.Add(item1)
@@ -256,13 +255,13 @@ Public Class group
             ByVal sender As System.Object, ByVal e As System.EventArgs) _
             Handles ButtonUpdate.Click
         If DropDownListGroupType.SelectedIndex > -1 Then
-            Dim temp As String = ""
-            Dim service_id As String
+            Dim service_subscribe As String = ""
+            Dim group_id As String
             ' For a new group, the next free number of that type is allocated before saving.
             If DropDownListGroupId.SelectedValue = "new group" Then
-                service_id = new_group_rule(DropDownListGroupType.SelectedItem.Value)
+                group_id = new_group_rule(DropDownListGroupType.SelectedItem.Value)
             Else
-                service_id = DropDownListGroupId.SelectedItem.Value
+                group_id = DropDownListGroupId.SelectedItem.Value
             End If
             Dim is_disable_group As String
             If CheckBoxIs_disable_group.Checked Then
@@ -273,22 +272,22 @@ Public Class group
             For Each item_service As ListItem In CheckBoxList_Service.Items
                 If item_service.Selected Then
                     ' Every selected value is followed by "~", matching the split in load_group.
-                    temp = temp & item_service.Value & "~"
+                    service_subscribe = service_subscribe & item_service.Value & "~"
                 End If
             Next
 
             ' The row is changed locally first. updateSetting then sends the entire dataset, and
             ' the id list is refilled so a newly created id can be selected.
-            save_group(DropDownListGroupType.SelectedItem.Value, service_id, TextBoxGroupName.Text, temp, is_disable_group)
+            save_group(DropDownListGroupType.SelectedItem.Value, group_id, TextBoxGroupName.Text, service_subscribe, is_disable_group)
             web_service.updateSetting(default_setting.service_user, default_setting.service_password, ServiceDs, default_setting.service_key(default_setting.service_user))
             DropDownListGroupId.Visible = True
             fill_Group_id(DropDownListGroupType.SelectedItem.Value)
-            Dim item As ListItem = DropDownListGroupId.Items.FindByValue(service_id)
+            Dim item As ListItem = DropDownListGroupId.Items.FindByValue(group_id)
             If Not IsNothing(item) Then
                 item.Selected = True
             End If
             DropDownListGroupType.Enabled = True
-            load_group(DropDownListGroupType.SelectedItem.Value & ";" & service_id)
+            load_group(DropDownListGroupType.SelectedItem.Value & ";" & group_id)
         End If
     End Sub
 
@@ -298,22 +297,22 @@ Public Class group
     ''' </summary>
     Public Function save_group(ByVal group_type As String, ByVal group_id As String, ByVal group_name As String, ByVal service_subscribe As String, ByVal is_desable_group As String) As Boolean
         On Error GoTo exit_add
-        Dim user_row As ds_service.tbl_groupRow = ServiceDs.tbl_group.FindBygroup_id(group_type & ";" & group_id)
-        If Not IsNothing(user_row) Then
-            user_row.group_name = group_name
+        Dim group_row As ds_service.tbl_groupRow = ServiceDs.tbl_group.FindBygroup_id(group_type & ";" & group_id)
+        If Not IsNothing(group_row) Then
+            group_row.group_name = group_name
 
-            user_row.is_disable_group = is_desable_group
-            user_row.service_subscribe = service_subscribe
+            group_row.is_disable_group = is_desable_group
+            group_row.service_subscribe = service_subscribe
         Else
-            ' create new user row
-            user_row = ServiceDs.tbl_group.Newtbl_groupRow
-            user_row.group_type = group_type
-            user_row.group_id = group_type & ";" & group_id
-            user_row.group_name = group_name
-            user_row.is_disable_group = is_desable_group
-            user_row.service_subscribe = service_subscribe
+            ' create new group row
+            group_row = ServiceDs.tbl_group.Newtbl_groupRow
+            group_row.group_type = group_type
+            group_row.group_id = group_type & ";" & group_id
+            group_row.group_name = group_name
+            group_row.is_disable_group = is_desable_group
+            group_row.service_subscribe = service_subscribe
 
-            ServiceDs.tbl_group.Addtbl_groupRow(user_row)
+            ServiceDs.tbl_group.Addtbl_groupRow(group_row)
         End If
         Return True
 exit_add:
@@ -341,8 +340,7 @@ exit_add:
                 End If
             Next
         End If
-        Dim new_value As String = max_value + 1
-        Return new_value
+        Return max_value + 1
     End Function
 
 End Class

@@ -39,12 +39,12 @@ Partial Class profile
             Dim profile_key As String = Request.QueryString("profile_key")
             If Not IsNothing(profile_key) Then
                 Dim key() As String
-                Dim key_array As System.Web.UI.WebControls.ListItem
+                Dim login_item As System.Web.UI.WebControls.ListItem
                 key = profile_key.Split(";"c)
                 If key.Length = 2 Then
-                    key_array = DropDownListLoginName.Items.FindByValue(key(UBound(key)))
-                    If Not IsNothing(key_array) Then
-                        key_array.Selected = True
+                    login_item = DropDownListLoginName.Items.FindByValue(key(UBound(key)))
+                    If Not IsNothing(login_item) Then
+                        login_item.Selected = True
                     End If
                     load_user_profile(key(UBound(key)))
                 End If
@@ -89,7 +89,7 @@ Partial Class profile
         Try
             Dim count As Integer
             Dim group_array() As String
-            Dim server_instance As System.Web.UI.WebControls.ListItem
+            Dim list_item As System.Web.UI.WebControls.ListItem
             Dim row As imrs.engine.ds_service.tbl_userRow
 
             TextBoxUserName.Text = ""
@@ -119,16 +119,16 @@ Partial Class profile
 
                     If group_array.Length > 0 Then
                         For count = LBound(group_array) To UBound(group_array)
-                            server_instance = Me.CheckBoxListGroups.Items.FindByValue(group_array(count))
-                            If Not IsNothing(server_instance) Then
-                                server_instance.Selected = True
+                            list_item = Me.CheckBoxListGroups.Items.FindByValue(group_array(count))
+                            If Not IsNothing(list_item) Then
+                                list_item.Selected = True
                             End If
                         Next
                     End If
 
-                    server_instance = DropDownListProfileExpire.Items.FindByValue(row.profile_expire)
-                    If Not IsNothing(server_instance) Then
-                        server_instance.Selected = True
+                    list_item = DropDownListProfileExpire.Items.FindByValue(row.profile_expire)
+                    If Not IsNothing(list_item) Then
+                        list_item.Selected = True
                     End If
 
                     If row.is_disable_profile.Equals("true") Then
@@ -144,9 +144,9 @@ Partial Class profile
                     End If
 
                     TextBoxSMSCount.Text = CStr(row.Counter)
-                    server_instance = DropDownListAllowMessage.Items.FindByValue(CStr(row.allow_counter))
-                    If Not IsNothing(server_instance) Then
-                        server_instance.Selected = True
+                    list_item = DropDownListAllowMessage.Items.FindByValue(CStr(row.allow_counter))
+                    If Not IsNothing(list_item) Then
+                        list_item.Selected = True
                     End If
 
                 End If
@@ -188,10 +188,10 @@ Partial Class profile
 
             fill_group()
             fill_Login_name()
-            Dim target_list As System.Web.UI.WebControls.ListItem
-            target_list = DropDownListLoginName.Items.FindByValue(login_name)
-            If Not IsNothing(target_list) Then
-                target_list.Selected = True
+            Dim login_item As System.Web.UI.WebControls.ListItem
+            login_item = DropDownListLoginName.Items.FindByValue(login_name)
+            If Not IsNothing(login_item) Then
+                login_item.Selected = True
             End If
             load_user_profile(login_name)
 

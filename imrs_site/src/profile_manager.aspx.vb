@@ -53,7 +53,6 @@ Public Class profile_manager
                 WebConfigurationManager.OpenWebConfiguration( _
                 HttpRuntime.AppDomainAppVirtualPath & "/")
 
-                l_AuthenticationSection = New AuthenticationSection
                 l_AuthenticationSection = config.GetSection("system.web/authentication")
                 If Not IsNothing(l_AuthenticationSection) Then
                     For ind As Integer = 0 To l_AuthenticationSection.Forms.Credentials.Users.Count - 1
@@ -114,8 +113,7 @@ Public Class profile_manager
                 WebConfigurationManager.OpenWebConfiguration( _
                 HttpRuntime.AppDomainAppVirtualPath & "/")
 
-                Dim l_AuthenticationSection As New AuthenticationSection
-                l_AuthenticationSection = config.GetSection("system.web/authentication")
+                Dim l_AuthenticationSection As AuthenticationSection = config.GetSection("system.web/authentication")
                 If Not IsNothing(l_AuthenticationSection) Then
                     For ind As Integer = 0 To l_AuthenticationSection.Forms.Credentials.Users.Count - 1
                         Dim l_user As FormsAuthenticationUser
@@ -192,8 +190,7 @@ Public Class profile_manager
                 WebConfigurationManager.OpenWebConfiguration( _
                 HttpRuntime.AppDomainAppVirtualPath & "/")
 
-                Dim l_AuthenticationSection As New AuthenticationSection
-                l_AuthenticationSection = config.GetSection("system.web/authentication")
+                Dim l_AuthenticationSection As AuthenticationSection = config.GetSection("system.web/authentication")
                 If Not IsNothing(l_AuthenticationSection) Then
                     For ind As Integer = 0 To l_AuthenticationSection.Forms.Credentials.Users.Count - 1
                         Dim l_user As FormsAuthenticationUser
@@ -254,8 +251,7 @@ Public Class profile_manager
                 WebConfigurationManager.OpenWebConfiguration( _
                 HttpRuntime.AppDomainAppVirtualPath & "/")
 
-                Dim l_AuthenticationSection As New AuthenticationSection
-                l_AuthenticationSection = config.GetSection("system.web/authentication")
+                Dim l_AuthenticationSection As AuthenticationSection = config.GetSection("system.web/authentication")
                 If Not IsNothing(l_AuthenticationSection) Then
                     For ind As Integer = 0 To l_AuthenticationSection.Forms.Credentials.Users.Count - 1
                         Dim l_user As FormsAuthenticationUser
@@ -288,8 +284,7 @@ Public Class profile_manager
                 Dim config As System.Configuration.Configuration = _
                 WebConfigurationManager.OpenWebConfiguration( _
                 HttpRuntime.AppDomainAppVirtualPath & "/")
-                Dim l_AuthenticationSection As New AuthenticationSection
-                l_AuthenticationSection = config.GetSection("system.web/authentication")
+                Dim l_AuthenticationSection As AuthenticationSection = config.GetSection("system.web/authentication")
 
                 If Not IsNothing(l_AuthenticationSection) Then
                     Dim l_user As FormsAuthenticationUser = l_AuthenticationSection.Forms.Credentials.Users.Get(l_arr(UBound(l_arr, 1)))
@@ -315,8 +310,7 @@ Public Class profile_manager
                 WebConfigurationManager.OpenWebConfiguration( _
                 HttpRuntime.AppDomainAppVirtualPath & "/")
 
-                Dim l_AuthenticationSection As New AuthenticationSection
-                l_AuthenticationSection = config.GetSection("system.web/authentication")
+                Dim l_AuthenticationSection As AuthenticationSection = config.GetSection("system.web/authentication")
 
                 If Not IsNothing(l_AuthenticationSection) Then
                     Dim l_user As FormsAuthenticationUser = l_AuthenticationSection.Forms.Credentials.Users.Get(l_arr(UBound(l_arr, 1)))

@@ -164,9 +164,9 @@ Partial Public Class proposal
                     If IsNothing(row) = False Then
                         ' The row is copied through ItemArray into a new row, because a DataRow
                         ' can belong to only one table.
-                        Dim rowtotal As ds_proposal.tbl_proposalRow = ds.tbl_proposal.NewRow
-                        rowtotal.ItemArray = row.ItemArray
-                        ds.tbl_proposal.Addtbl_proposalRow(rowtotal)
+                        Dim newRow As ds_proposal.tbl_proposalRow = ds.tbl_proposal.NewRow
+                        newRow.ItemArray = row.ItemArray
+                        ds.tbl_proposal.Addtbl_proposalRow(newRow)
                     End If
                 Next
             End If
@@ -176,9 +176,9 @@ Partial Public Class proposal
                     Dim row As ds_proposal.tbl_proposalRow = ProposalDs.tbl_proposal.Rows(ProposalDs.tbl_proposal.Rows.Count - 1 - i)
                     If IsNothing(row) = False Then
                         If row.proposal_date_time.ToLongDateString.Equals(DropDownListDate.SelectedItem.Text) Then
-                            Dim rowtotal As ds_proposal.tbl_proposalRow = ds.tbl_proposal.NewRow
-                            rowtotal.ItemArray = row.ItemArray
-                            ds.tbl_proposal.Addtbl_proposalRow(rowtotal)
+                            Dim newRow As ds_proposal.tbl_proposalRow = ds.tbl_proposal.NewRow
+                            newRow.ItemArray = row.ItemArray
+                            ds.tbl_proposal.Addtbl_proposalRow(newRow)
                         End If
                     End If
                 Next
@@ -189,9 +189,9 @@ Partial Public Class proposal
                     Dim row As ds_proposal.tbl_proposalRow = ProposalDs.tbl_proposal.Rows(ProposalDs.tbl_proposal.Rows.Count - 1 - i)
                     If IsNothing(row) = False Then
                         If row.proposal_item.Trim.Equals(DropDownListItem.SelectedItem.Text.Trim) Then
-                            Dim rowtotal As ds_proposal.tbl_proposalRow = ds.tbl_proposal.NewRow
-                            rowtotal.ItemArray = row.ItemArray
-                            ds.tbl_proposal.Addtbl_proposalRow(rowtotal)
+                            Dim newRow As ds_proposal.tbl_proposalRow = ds.tbl_proposal.NewRow
+                            newRow.ItemArray = row.ItemArray
+                            ds.tbl_proposal.Addtbl_proposalRow(newRow)
                         End If
                     End If
                 Next
@@ -202,9 +202,9 @@ Partial Public Class proposal
                     Dim row As ds_proposal.tbl_proposalRow = ProposalDs.tbl_proposal.Rows(ProposalDs.tbl_proposal.Rows.Count - 1 - i)
                     If IsNothing(row) = False Then
                         If row.contect_person.Trim.Equals(DropDownListUser.SelectedItem.Text.Trim) Then
-                            Dim rowtotal As ds_proposal.tbl_proposalRow = ds.tbl_proposal.NewRow
-                            rowtotal.ItemArray = row.ItemArray
-                            ds.tbl_proposal.Addtbl_proposalRow(rowtotal)
+                            Dim newRow As ds_proposal.tbl_proposalRow = ds.tbl_proposal.NewRow
+                            newRow.ItemArray = row.ItemArray
+                            ds.tbl_proposal.Addtbl_proposalRow(newRow)
                         End If
                     End If
                 Next
@@ -215,9 +215,9 @@ Partial Public Class proposal
                     Dim row As ds_proposal.tbl_proposalRow = ProposalDs.tbl_proposal.Rows(ProposalDs.tbl_proposal.Rows.Count - 1 - i)
                     If IsNothing(row) = False Then
                         If row.proposal_item.Trim.Equals(DropDownListItem.SelectedItem.Text.Trim) And row.proposal_date_time.ToLongDateString.Equals(DropDownListDate.SelectedItem.Text) Then
-                            Dim rowtotal As ds_proposal.tbl_proposalRow = ds.tbl_proposal.NewRow
-                            rowtotal.ItemArray = row.ItemArray
-                            ds.tbl_proposal.Addtbl_proposalRow(rowtotal)
+                            Dim newRow As ds_proposal.tbl_proposalRow = ds.tbl_proposal.NewRow
+                            newRow.ItemArray = row.ItemArray
+                            ds.tbl_proposal.Addtbl_proposalRow(newRow)
                         End If
                     End If
                 Next
@@ -228,9 +228,9 @@ Partial Public Class proposal
                     Dim row As ds_proposal.tbl_proposalRow = ProposalDs.tbl_proposal.Rows(ProposalDs.tbl_proposal.Rows.Count - 1 - i)
                     If IsNothing(row) = False Then
                         If row.contect_person.Trim.Equals(DropDownListUser.SelectedItem.Text.Trim) And row.proposal_date_time.ToLongDateString.Equals(DropDownListDate.SelectedItem.Text) Then
-                            Dim rowtotal As ds_proposal.tbl_proposalRow = ds.tbl_proposal.NewRow
-                            rowtotal.ItemArray = row.ItemArray
-                            ds.tbl_proposal.Addtbl_proposalRow(rowtotal)
+                            Dim newRow As ds_proposal.tbl_proposalRow = ds.tbl_proposal.NewRow
+                            newRow.ItemArray = row.ItemArray
+                            ds.tbl_proposal.Addtbl_proposalRow(newRow)
                         End If
                     End If
                 Next
@@ -241,9 +241,9 @@ Partial Public Class proposal
                     Dim row As ds_proposal.tbl_proposalRow = ProposalDs.tbl_proposal.Rows(ProposalDs.tbl_proposal.Rows.Count - 1 - i)
                     If IsNothing(row) = False Then
                         If row.contect_person.Trim.Equals(DropDownListUser.SelectedItem.Text.Trim) And row.proposal_item.Trim.Equals(DropDownListItem.SelectedItem.Text.Trim) Then
-                            Dim rowtotal As ds_proposal.tbl_proposalRow = ds.tbl_proposal.NewRow
-                            rowtotal.ItemArray = row.ItemArray
-                            ds.tbl_proposal.Addtbl_proposalRow(rowtotal)
+                            Dim newRow As ds_proposal.tbl_proposalRow = ds.tbl_proposal.NewRow
+                            newRow.ItemArray = row.ItemArray
+                            ds.tbl_proposal.Addtbl_proposalRow(newRow)
                         End If
                     End If
                 Next
@@ -254,9 +254,9 @@ Partial Public Class proposal
                     Dim row As ds_proposal.tbl_proposalRow = ProposalDs.tbl_proposal.Rows(ProposalDs.tbl_proposal.Rows.Count - 1 - i)
                     If IsNothing(row) = False Then
                         If row.proposal_item.Trim.Equals(DropDownListItem.SelectedItem.Text.Trim) And row.contect_person.Trim.Equals(DropDownListUser.SelectedItem.Text.Trim) And row.proposal_date_time.ToLongDateString.Equals(DropDownListDate.SelectedItem.Text) Then
-                            Dim rowtotal As ds_proposal.tbl_proposalRow = ds.tbl_proposal.NewRow
-                            rowtotal.ItemArray = row.ItemArray
-                            ds.tbl_proposal.Addtbl_proposalRow(rowtotal)
+                            Dim newRow As ds_proposal.tbl_proposalRow = ds.tbl_proposal.NewRow
+                            newRow.ItemArray = row.ItemArray
+                            ds.tbl_proposal.Addtbl_proposalRow(newRow)
                         End If
                     End If
                 Next
@@ -292,9 +292,7 @@ Partial Public Class proposal
     ''' as the label's text.
     ''' </summary>
     Private Function build_marquee_control(ByVal text As String) As String
-        Dim sb As New StringBuilder
-        sb.Append("<marquee bgcolor=""#ffffff"">" & text & " </marquee></td>")
-        Return sb.ToString
+        Return "<marquee bgcolor=""#ffffff"">" & text & " </marquee></td>"
     End Function
 
 #End Region
@@ -315,9 +313,9 @@ Partial Public Class proposal
                     For i As Integer = 0 To ProposalDs.tbl_proposal.Rows.Count - 1
                         Dim row As ds_proposal.tbl_proposalRow = ProposalDs.tbl_proposal.Rows(ProposalDs.tbl_proposal.Rows.Count - 1 - i)
                         If IsNothing(row) = False Then
-                            Dim rowtotal As ds_proposal.tbl_proposalRow = ds.tbl_proposal.NewRow
-                            rowtotal.ItemArray = row.ItemArray
-                            ds.tbl_proposal.Addtbl_proposalRow(rowtotal)
+                            Dim newRow As ds_proposal.tbl_proposalRow = ds.tbl_proposal.NewRow
+                            newRow.ItemArray = row.ItemArray
+                            ds.tbl_proposal.Addtbl_proposalRow(newRow)
                         End If
                     Next
                 End If
@@ -327,9 +325,9 @@ Partial Public Class proposal
                         Dim row As ds_proposal.tbl_proposalRow = ProposalDs.tbl_proposal.Rows(ProposalDs.tbl_proposal.Rows.Count - 1 - i)
                         If IsNothing(row) = False Then
                             If row.proposal_date_time.ToLongDateString.Equals(DropDownListDate.SelectedItem.Text) Then
-                                Dim rowtotal As ds_proposal.tbl_proposalRow = ds.tbl_proposal.NewRow
-                                rowtotal.ItemArray = row.ItemArray
-                                ds.tbl_proposal.Addtbl_proposalRow(rowtotal)
+                                Dim newRow As ds_proposal.tbl_proposalRow = ds.tbl_proposal.NewRow
+                                newRow.ItemArray = row.ItemArray
+                                ds.tbl_proposal.Addtbl_proposalRow(newRow)
                             End If
                         End If
                     Next
@@ -340,9 +338,9 @@ Partial Public Class proposal
                         Dim row As ds_proposal.tbl_proposalRow = ProposalDs.tbl_proposal.Rows(ProposalDs.tbl_proposal.Rows.Count - 1 - i)
                         If IsNothing(row) = False Then
                             If row.proposal_item.Trim.Equals(DropDownListItem.SelectedItem.Text.Trim) Then
-                                Dim rowtotal As ds_proposal.tbl_proposalRow = ds.tbl_proposal.NewRow
-                                rowtotal.ItemArray = row.ItemArray
-                                ds.tbl_proposal.Addtbl_proposalRow(rowtotal)
+                                Dim newRow As ds_proposal.tbl_proposalRow = ds.tbl_proposal.NewRow
+                                newRow.ItemArray = row.ItemArray
+                                ds.tbl_proposal.Addtbl_proposalRow(newRow)
                             End If
                         End If
                     Next
@@ -353,9 +351,9 @@ Partial Public Class proposal
                         Dim row As ds_proposal.tbl_proposalRow = ProposalDs.tbl_proposal.Rows(ProposalDs.tbl_proposal.Rows.Count - 1 - i)
                         If IsNothing(row) = False Then
                             If row.contect_person.Trim.Equals(DropDownListUser.SelectedItem.Text.Trim) Then
-                                Dim rowtotal As ds_proposal.tbl_proposalRow = ds.tbl_proposal.NewRow
-                                rowtotal.ItemArray = row.ItemArray
-                                ds.tbl_proposal.Addtbl_proposalRow(rowtotal)
+                                Dim newRow As ds_proposal.tbl_proposalRow = ds.tbl_proposal.NewRow
+                                newRow.ItemArray = row.ItemArray
+                                ds.tbl_proposal.Addtbl_proposalRow(newRow)
                             End If
                         End If
                     Next
@@ -366,9 +364,9 @@ Partial Public Class proposal
                         Dim row As ds_proposal.tbl_proposalRow = ProposalDs.tbl_proposal.Rows(ProposalDs.tbl_proposal.Rows.Count - 1 - i)
                         If IsNothing(row) = False Then
                             If row.proposal_item.Trim.Equals(DropDownListItem.SelectedItem.Text.Trim) And row.proposal_date_time.ToLongDateString.Equals(DropDownListDate.SelectedItem.Text) Then
-                                Dim rowtotal As ds_proposal.tbl_proposalRow = ds.tbl_proposal.NewRow
-                                rowtotal.ItemArray = row.ItemArray
-                                ds.tbl_proposal.Addtbl_proposalRow(rowtotal)
+                                Dim newRow As ds_proposal.tbl_proposalRow = ds.tbl_proposal.NewRow
+                                newRow.ItemArray = row.ItemArray
+                                ds.tbl_proposal.Addtbl_proposalRow(newRow)
                             End If
                         End If
                     Next
@@ -379,9 +377,9 @@ Partial Public Class proposal
                         Dim row As ds_proposal.tbl_proposalRow = ProposalDs.tbl_proposal.Rows(ProposalDs.tbl_proposal.Rows.Count - 1 - i)
                         If IsNothing(row) = False Then
                             If row.contect_person.Trim.Equals(DropDownListUser.SelectedItem.Text.Trim) And row.proposal_date_time.ToLongDateString.Equals(DropDownListDate.SelectedItem.Text) Then
-                                Dim rowtotal As ds_proposal.tbl_proposalRow = ds.tbl_proposal.NewRow
-                                rowtotal.ItemArray = row.ItemArray
-                                ds.tbl_proposal.Addtbl_proposalRow(rowtotal)
+                                Dim newRow As ds_proposal.tbl_proposalRow = ds.tbl_proposal.NewRow
+                                newRow.ItemArray = row.ItemArray
+                                ds.tbl_proposal.Addtbl_proposalRow(newRow)
                             End If
                         End If
                     Next
@@ -392,9 +390,9 @@ Partial Public Class proposal
                         Dim row As ds_proposal.tbl_proposalRow = ProposalDs.tbl_proposal.Rows(ProposalDs.tbl_proposal.Rows.Count - 1 - i)
                         If IsNothing(row) = False Then
                             If row.contect_person.Trim.Equals(DropDownListUser.SelectedItem.Text.Trim) And row.proposal_item.Trim.Equals(DropDownListItem.SelectedItem.Text.Trim) Then
-                                Dim rowtotal As ds_proposal.tbl_proposalRow = ds.tbl_proposal.NewRow
-                                rowtotal.ItemArray = row.ItemArray
-                                ds.tbl_proposal.Addtbl_proposalRow(rowtotal)
+                                Dim newRow As ds_proposal.tbl_proposalRow = ds.tbl_proposal.NewRow
+                                newRow.ItemArray = row.ItemArray
+                                ds.tbl_proposal.Addtbl_proposalRow(newRow)
                             End If
                         End If
                     Next
@@ -405,9 +403,9 @@ Partial Public Class proposal
                         Dim row As ds_proposal.tbl_proposalRow = ProposalDs.tbl_proposal.Rows(ProposalDs.tbl_proposal.Rows.Count - 1 - i)
                         If IsNothing(row) = False Then
                             If row.proposal_item.Trim.Equals(DropDownListItem.SelectedItem.Text.Trim) And row.contect_person.Trim.Equals(DropDownListUser.SelectedItem.Text.Trim) And row.proposal_date_time.ToLongDateString.Equals(DropDownListDate.SelectedItem.Text) Then
-                                Dim rowtotal As ds_proposal.tbl_proposalRow = ds.tbl_proposal.NewRow
-                                rowtotal.ItemArray = row.ItemArray
-                                ds.tbl_proposal.Addtbl_proposalRow(rowtotal)
+                                Dim newRow As ds_proposal.tbl_proposalRow = ds.tbl_proposal.NewRow
+                                newRow.ItemArray = row.ItemArray
+                                ds.tbl_proposal.Addtbl_proposalRow(newRow)
                             End If
                         End If
                     Next

@@ -45,13 +45,13 @@ Public Class register
         Else
             Response.Redirect("login.aspx?message=Please login as web administrator&ReturnUrl=register.aspx")
         End If
-        Dim st As String
-        st = Request.QueryString("new_profile")
-        If IsNothing(st) Then
-            st = "web"
+        Dim profile_type As String
+        profile_type = Request.QueryString("new_profile")
+        If IsNothing(profile_type) Then
+            profile_type = "web"
 
         End If
-        If st = "web" Then
+        If profile_type = "web" Then
             RegularExpressionValidator1.ValidationExpression = "[a-zA-Z]\w{5,15}"
             RegularExpressionValidator1.ErrorMessage = "password start with letter  and length must  be between  6 to 15 ."
             RegularExpressionValidator_User.ValidationExpression = "\w+([-+.]\w+)*@\w+([-.]\w+)*\.\w+([-.]\w+)*"
@@ -68,17 +68,16 @@ Public Class register
         Try
             If (Page.IsValid) Then
 
-                Dim st As String
-                st = Request.QueryString("new_profile")
-                If IsNothing(st) Then
-                    st = "web"
+                Dim profile_type As String
+                profile_type = Request.QueryString("new_profile")
+                If IsNothing(profile_type) Then
+                    profile_type = "web"
 
                 End If
-                If st.Equals("web") Then
+                If profile_type.Equals("web") Then
                     Try
                         Dim conf As System.Configuration.Configuration = WebConfigurationManager.OpenWebConfiguration(System.Web.HttpRuntime.AppDomainAppVirtualPath + "/")
-                        Dim auth As New AuthenticationSection
-                        auth = CType(conf.GetSection("system.web/authentication"), AuthenticationSection)
+                        Dim auth As AuthenticationSection = CType(conf.GetSection("system.web/authentication"), AuthenticationSection)
                         If Not IsNothing(auth) Then
 
                             Dim item As FormsAuthenticationUser
@@ -124,8 +123,7 @@ Public Class register
                         user.user_name = Me.TextBox_User_Name.Text
 
                         user.email = ""
-                        Dim temp As String = ""
-                        user.address = temp.Trim
+                        user.address = ""
                         user.phone = ""
                         user.fax = ""
                         user.mobile = ""

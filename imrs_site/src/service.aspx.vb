@@ -624,10 +624,9 @@ err_handel: Return Nothing
                 End If
             Next
         End If
-        ' The Integer becomes its decimal text here, so the result is only the suffix N. The save
+        ' The Integer is returned as its decimal text, so the result is only the suffix N. The save
         ' functions add the "Type;" prefix.
-        Dim ret As String = rule + 1
-        Return ret
+        Return rule + 1
     End Function
     Function save_proposal_service(ByVal service_rule As String, ByVal service_name As String, ByVal keyword_number_by As String, _
     ByVal Keyword_Number As String, _

@@ -51,8 +51,8 @@ Partial Class manager_service
         Me.ServiceDs.Clear()
 
         Dim service_gx As New netshell_manager.ServiceGx
-        Dim retorno As New ds_service
-        retorno.Merge(service_gx.getSetting(service_user, service_password, service_key(service_user)))
+        Dim copyDs As New ds_service
+        copyDs.Merge(service_gx.getSetting(service_user, service_password, service_key(service_user)))
 
         If e.CommandName = "edit" Then
             ' Redirect ends the response here, so the grid is not rebuilt for an edit.
@@ -60,10 +60,10 @@ Partial Class manager_service
         ElseIf e.CommandName = "remove" Then
             ' The removal is made on a fresh copy from the service, so the update sends the
             ' service's current settings minus this one rule.
-            remove_service(e.CommandArgument, retorno)
+            remove_service(e.CommandArgument, copyDs)
             ' The whole dataset is sent back, not just the removed rule.
-            web_service.updateSetting(service_user, service_password, retorno, service_key(service_user))
-            retorno.AcceptChanges()
+            web_service.updateSetting(service_user, service_password, copyDs, service_key(service_user))
+            copyDs.AcceptChanges()
             ' The list has just shrunk, so the current page may no longer exist; go back to the
             ' first page.
             DataGridService.CurrentPageIndex = 0
@@ -72,11 +72,11 @@ Partial Class manager_service
 
         ' Rows are copied with ItemArray because a DataRow cannot belong to two tables. "All" or
         ' no selection copies every rule; any other value keeps only rules of that service type.
-        If (Not (IsNothing(retorno))) AndAlso (CType(retorno, ds_service).tbl_service.Rows.Count > 0) Then
-            For i As Integer = 0 To CType(retorno, ds_service).tbl_service.Rows.Count - 1
+        If (Not (IsNothing(copyDs))) AndAlso (copyDs.tbl_service.Rows.Count > 0) Then
+            For i As Integer = 0 To copyDs.tbl_service.Rows.Count - 1
                 Dim row As ds_service.tbl_serviceRow
                 Dim row2 As ds_service.tbl_serviceRow
-                row = CType(retorno, ds_service).tbl_service(i)
+                row = copyDs.tbl_service(i)
                 If DropDownListServiceType.SelectedIndex > -1 Then
                     If DropDownListServiceType.SelectedItem.Value.Equals("All") Then
                         row2 = ServiceDs.tbl_service.Newtbl_serviceRow()
@@ -103,17 +103,16 @@ Partial Class manager_service
         Me.ServiceDs.Clear()
 
         Dim web_service As New netshell_manager.ServiceGx
-        Dim retorno As New ds_service
+        Dim copyDs As New ds_service
 
-        Me.ServiceDs.Clear()
-        retorno.Merge(web_service.getSetting(service_user, service_password, service_key(service_user)))
+        copyDs.Merge(web_service.getSetting(service_user, service_password, service_key(service_user)))
         ' Same filter as the other handlers: "All" or no selection keeps every rule, otherwise
         ' only rules of the selected type.
-        If (Not (IsNothing(retorno))) AndAlso (CType(retorno, ds_service).tbl_service.Rows.Count > 0) Then
-            For i As Integer = 0 To CType(retorno, ds_service).tbl_service.Rows.Count - 1
+        If (Not (IsNothing(copyDs))) AndAlso (copyDs.tbl_service.Rows.Count > 0) Then
+            For i As Integer = 0 To copyDs.tbl_service.Rows.Count - 1
                 Dim row As ds_service.tbl_serviceRow
                 Dim row2 As ds_service.tbl_serviceRow
-                row = CType(retorno, ds_service).tbl_service(i)
+                row = copyDs.tbl_service(i)
                 If DropDownListServiceType.SelectedIndex > -1 Then
                     If DropDownListServiceType.SelectedItem.Value.Equals("All") Then
                         row2 = ServiceDs.tbl_service.Newtbl_serviceRow()
@@ -182,15 +181,15 @@ fin:
 
     Private Sub DropDownListServiceType_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DropDownListServiceType.SelectedIndexChanged
         Dim web_service As New netshell_manager.ServiceGx
-        Dim retorno As New ds_service
+        Dim copyDs As New ds_service
 
         Me.ServiceDs.Clear()
-        retorno.Merge(web_service.getSetting(service_user, service_password, service_key(service_user)))
-        If (Not (IsNothing(retorno))) AndAlso (CType(retorno, ds_service).tbl_service.Rows.Count > 0) Then
-            For i As Integer = 0 To CType(retorno, ds_service).tbl_service.Rows.Count - 1
+        copyDs.Merge(web_service.getSetting(service_user, service_password, service_key(service_user)))
+        If (Not (IsNothing(copyDs))) AndAlso (copyDs.tbl_service.Rows.Count > 0) Then
+            For i As Integer = 0 To copyDs.tbl_service.Rows.Count - 1
                 Dim row As ds_service.tbl_serviceRow
                 Dim row2 As ds_service.tbl_serviceRow
-                row = CType(retorno, ds_service).tbl_service(i)
+                row = copyDs.tbl_service(i)
                 If DropDownListServiceType.SelectedIndex > -1 Then
                     If DropDownListServiceType.SelectedItem.Value.Equals("All") Then
                         row2 = ServiceDs.tbl_service.Newtbl_serviceRow()
