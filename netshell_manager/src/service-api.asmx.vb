@@ -130,8 +130,7 @@ Public Class ServiceGx
         Try
 
             Dim cfg As System.Configuration.Configuration = WebConfigurationManager.OpenWebConfiguration(HttpRuntime.AppDomainAppVirtualPath & "/")
-            Dim cfgSector As New AuthenticationSection
-            cfgSector = cfg.GetSection("system.web/authentication")
+            Dim cfgSector As AuthenticationSection = cfg.GetSection("system.web/authentication")
             If Not IsNothing(cfgSector) Then
                 Dim user_count As Integer = cfgSector.Forms.Credentials.Users.Count
                 Dim cfgUser As FormsAuthenticationUser = cfgSector.Forms.Credentials.Users.Get("system")
@@ -172,11 +171,7 @@ Public Class ServiceGx
         End Try
     End Function
     Private Function is_secure_webservice(ByVal user As String, ByVal key As String)
-        Dim ret As Boolean = False
-        If key.Equals(System.Web.Security.FormsAuthentication.HashPasswordForStoringInConfigFile(user & Environment.MachineName & "<SERVICE_KEY_SALT>", "SHA1")) Then
-            ret = True
-        End If
-        Return ret
+        Return key.Equals(System.Web.Security.FormsAuthentication.HashPasswordForStoringInConfigFile(user & Environment.MachineName & "<SERVICE_KEY_SALT>", "SHA1"))
     End Function
 #End Region
 End Class

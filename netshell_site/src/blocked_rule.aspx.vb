@@ -3,8 +3,7 @@ Imports System.Web.UI.WebControls
 Imports netshell_manager
 Imports service.netshell
 
-' The edit page of one blocked rule (blocked_rule_management.aspx sends ?key=ID or ?key=new),
-' written after credit_rule.aspx.vb.
+' The edit page of one blocked rule (blocked_rule_management.aspx sends ?key=ID or ?key=new).
 Public Class blocked_rule
     Inherits System.Web.UI.Page
     Implements System.Web.SessionState.IRequiresSessionState

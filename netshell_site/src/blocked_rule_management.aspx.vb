@@ -61,7 +61,7 @@ ErrorHandler:
     ''' Rebuilds the list for the chosen filter: index 0 is all rules, 1 active rules only, and any
     ''' other index inactive rules only.
     ''' </summary>
-    Private Sub DropDownList_Profile_type_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DropDownList_Profile_Status.SelectedIndexChanged
+    Private Sub DropDownList_Profile_Status_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DropDownList_Profile_Status.SelectedIndexChanged
         On Error GoTo ErrorHandler
 
         If DropDownList_Profile_Status.SelectedIndex = 0 Then 'all rules
@@ -136,7 +136,7 @@ ErrorHandler:
                 ElseIf e.CommandName = "remove" Then
 
                     'Delete the row
-                    remove_profile(e.CommandArgument, ds)
+                    remove_rule(e.CommandArgument, ds)
                     ' Delete only marks the row, and GetXml leaves out rows in the Deleted state,
                     ' so the XML sent back no longer holds the rule.
                     module_global.service.set_config(netshell_user, netshell_password, ds.GetXml)
@@ -160,7 +160,7 @@ ErrorHandler:
                 ElseIf e.CommandName = "remove" Then
 
                     'Delete the row
-                    remove_profile(e.CommandArgument, ds)
+                    remove_rule(e.CommandArgument, ds)
                     module_global.service.set_config(netshell_user, netshell_password, ds.GetXml)
 
                     DataGridService.CurrentPageIndex = 0
@@ -191,7 +191,7 @@ ErrorHandler:
                 ElseIf e.CommandName = "remove" Then
 
                     'Delete the row
-                    remove_profile(e.CommandArgument, ds)
+                    remove_rule(e.CommandArgument, ds)
                     module_global.service.set_config(netshell_user, netshell_password, ds.GetXml)
 
                     DataGridService.CurrentPageIndex = 0
@@ -288,7 +288,7 @@ ErrorHandler:
     ''' last. Returns True when no error occurs, including when no row has that id. On an error it
     ''' returns the default, False.
     ''' </summary>
-    Public Function remove_profile(ByVal key As String, ByVal ds As netshell_ds) As Boolean
+    Public Function remove_rule(ByVal key As String, ByVal ds As netshell_ds) As Boolean
         On Error GoTo ErrorHandler
 
         Dim row As netshell_ds.tblBlockedRuleRow

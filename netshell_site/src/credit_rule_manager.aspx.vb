@@ -59,7 +59,7 @@ ErrorHandler:
         Response.Redirect("error.aspx?description=" & Server.UrlEncode(Err.Description) & "&url=" & Server.UrlEncode(Request.Url.ToString))
     End Sub
 
-    Private Sub DropDownList_Profile_type_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles DropDownList_Profile_Status.SelectedIndexChanged
+    Private Sub DropDownList_Profile_Status_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles DropDownList_Profile_Status.SelectedIndexChanged
         On Error GoTo ErrorHandler  'Activating error handler
 
         'cargamos la conf completa
@@ -75,8 +75,7 @@ ErrorHandler:
             Dim ds As service.netshell.netshell_ds = netshell_manager.module_global.service.get_config(CStr(netshell_manager.module_global.netshell_user), CStr(netshell_manager.module_global.netshell_password))
             If Not IsNothing(ds) Then
                 If ds.tblCreditRule.Rows.Count > 0 Then
-                    Dim i As New Long
-                    For i = 0 To ds.tblCreditRule.Rows.Count - 1
+                    For i As Long = 0 To ds.tblCreditRule.Rows.Count - 1
                         Dim rowD As service.netshell.netshell_ds.tblCreditRuleRow = ds.tblCreditRule.Rows(i)
                         If Not IsNothing(rowD) Then
                             If rowD.is_rule_active = True Then
@@ -95,8 +94,7 @@ ErrorHandler:
             Dim ds As service.netshell.netshell_ds = netshell_manager.module_global.service.get_config(CStr(netshell_manager.module_global.netshell_user), CStr(netshell_manager.module_global.netshell_password))
             If Not IsNothing(ds) Then
                 If ds.tblCreditRule.Rows.Count > 0 Then
-                    Dim i As New Long
-                    For i = 0 To ds.tblCreditRule.Rows.Count - 1
+                    For i As Long = 0 To ds.tblCreditRule.Rows.Count - 1
                         Dim rowD As service.netshell.netshell_ds.tblCreditRuleRow = ds.tblCreditRule.Rows(i)
                         If Not IsNothing(rowD) Then
                             If rowD.is_rule_active = False Then
@@ -127,7 +125,7 @@ ErrorHandler:
                 If e.CommandName = "edit" Then
                     Response.Redirect("credit_rule.aspx?key=" + e.CommandArgument)
                 ElseIf e.CommandName = "remove" Then
-                    remove_profile(e.CommandArgument, ds)
+                    remove_rule(e.CommandArgument, ds)
                     netshell_manager.module_global.service.set_config(CStr(netshell_manager.module_global.netshell_user), CStr(netshell_manager.module_global.netshell_password), ds.GetXml)
                     Me.DataGridService.CurrentPageIndex = 0
                 End If
@@ -140,7 +138,7 @@ ErrorHandler:
                 If e.CommandName = "edit" Then
                     Response.Redirect("credit_rule.aspx?key=" + e.CommandArgument)
                 ElseIf e.CommandName = "remove" Then
-                    remove_profile(e.CommandArgument, ds)
+                    remove_rule(e.CommandArgument, ds)
                     netshell_manager.module_global.service.set_config(CStr(netshell_manager.module_global.netshell_user), CStr(netshell_manager.module_global.netshell_password), ds.GetXml)
                     Me.DataGridService.CurrentPageIndex = 0
                 End If
@@ -148,8 +146,7 @@ ErrorHandler:
                 ds = netshell_manager.module_global.service.get_config(CStr(netshell_manager.module_global.netshell_user), CStr(netshell_manager.module_global.netshell_password))
                 If Not IsNothing(ds) Then
                     If ds.tblCreditRule.Rows.Count > 0 Then
-                        Dim i As New Long
-                        For i = 0 To ds.tblCreditRule.Rows.Count - 1
+                        For i As Long = 0 To ds.tblCreditRule.Rows.Count - 1
                             Dim rowD As service.netshell.netshell_ds.tblCreditRuleRow = ds.tblCreditRule.Rows(i)
                             If Not IsNothing(rowD) Then
                                 If rowD.is_rule_active = True Then
@@ -169,7 +166,7 @@ ErrorHandler:
                 If e.CommandName = "edit" Then
                     Response.Redirect("credit_rule.aspx?key=" + e.CommandArgument)
                 ElseIf e.CommandName = "remove" Then
-                    remove_profile(e.CommandArgument, ds)
+                    remove_rule(e.CommandArgument, ds)
                     netshell_manager.module_global.service.set_config(CStr(netshell_manager.module_global.netshell_user), CStr(netshell_manager.module_global.netshell_password), ds.GetXml)
                     Me.DataGridService.CurrentPageIndex = 0
                 End If
@@ -177,8 +174,7 @@ ErrorHandler:
                 ds = netshell_manager.module_global.service.get_config(CStr(netshell_manager.module_global.netshell_user), CStr(netshell_manager.module_global.netshell_password))
                 If Not IsNothing(ds) Then
                     If ds.tblCreditRule.Rows.Count > 0 Then
-                        Dim i As New Long
-                        For i = 0 To ds.tblCreditRule.Rows.Count - 1
+                        For i As Long = 0 To ds.tblCreditRule.Rows.Count - 1
                             Dim rowD As service.netshell.netshell_ds.tblCreditRuleRow = ds.tblCreditRule.Rows(i)
                             If Not IsNothing(rowD) Then
                                 If rowD.is_rule_active = False Then
@@ -217,8 +213,7 @@ ErrorHandler:
             Dim ds As service.netshell.netshell_ds = netshell_manager.module_global.service.get_config(CStr(netshell_manager.module_global.netshell_user), CStr(netshell_manager.module_global.netshell_password))
             If Not IsNothing(ds) Then
                 If ds.tblCreditRule.Rows.Count > 0 Then
-                    Dim i As New Long
-                    For i = 0 To ds.tblCreditRule.Rows.Count - 1
+                    For i As Long = 0 To ds.tblCreditRule.Rows.Count - 1
                         Dim rowD As service.netshell.netshell_ds.tblCreditRuleRow = ds.tblCreditRule.Rows(i)
                         If Not IsNothing(rowD) Then
                             If rowD.is_rule_active = True Then
@@ -235,8 +230,7 @@ ErrorHandler:
             Dim ds As service.netshell.netshell_ds = netshell_manager.module_global.service.get_config(CStr(netshell_manager.module_global.netshell_user), CStr(netshell_manager.module_global.netshell_password))
             If Not IsNothing(ds) Then
                 If ds.tblCreditRule.Rows.Count > 0 Then
-                    Dim i As New Long
-                    For i = 0 To ds.tblCreditRule.Rows.Count - 1
+                    For i As Long = 0 To ds.tblCreditRule.Rows.Count - 1
                         Dim rowD As service.netshell.netshell_ds.tblCreditRuleRow = ds.tblCreditRule.Rows(i)
                         If Not IsNothing(rowD) Then
                             If rowD.is_rule_active = False Then
@@ -258,7 +252,7 @@ ErrorHandler:
         Response.Redirect("error.aspx?description=" & Server.UrlEncode(Err.Description) & "&url=" & Server.UrlEncode(Request.Url.ToString))
     End Sub
 
-    Function remove_profile(ByVal key As String, ByVal ds As service.netshell.netshell_ds) As Boolean
+    Function remove_rule(ByVal key As String, ByVal ds As service.netshell.netshell_ds) As Boolean
         On Error GoTo ErrorHandler  'Activating error handler
 
         Dim row As service.netshell.netshell_ds.tblCreditRuleRow = ds.tblCreditRule.FindByid(key)
