@@ -22,7 +22,7 @@ Public Class FormGroup : Inherits DevComponents.DotNetBar.Office2007Form
             frm_main = value
         End Set
     End Property
-    Private Sub FormUser_Load(ByVal sender As Object, ByVal e As EventArgs) Handles MyBase.Load
+    Private Sub FormGroup_Load(ByVal sender As Object, ByVal e As EventArgs) Handles MyBase.Load
         ModuleOutlook.Set_Theme()
         Call AddGroup()
         If TypeOf globalSetting.m_BaseColorScheme Is eOffice2007ColorScheme Then

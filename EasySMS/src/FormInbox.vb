@@ -5,13 +5,13 @@ Public Class FormInbox
     ''' One reply form instance is reused for every Reply click, so its fields keep their values
     ''' between uses.
     ''' </summary>
-    Dim f_ As New FrmClient
+    Dim replyForm As New FrmClient
     ''' <summary>
     ''' Shared by every inbox instance; it guards the appends to the event log list.
     ''' </summary>
     Public Shared lk As New Threading.ReaderWriterLock
 
-    Private Sub Form1_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub FormInbox_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Set_Theme()
         Try
             If TypeOf (globalSetting.m_BaseColorScheme) Is DevComponents.DotNetBar.Rendering.eOffice2007ColorScheme Then
@@ -56,17 +56,17 @@ Public Class FormInbox
         On Error GoTo l0
         load_user_setting()
         Dim i As Integer
-        Dim SMI As New service.netshell.ServiceNeXT
+        Dim gateway As New service.netshell.ServiceNeXT
         add_log("Client", "your sms receive request send to netshell")
-        Dim stx As String = SMI.read(netshell_user, netshell_password)
+        Dim reply As String = gateway.read(netshell_user, netshell_password)
 
         ' A reply starting with "Error:" ends this poll, and add_log strips that prefix.
-        If stx.StartsWith("Error:") Then
-            add_log("Server", stx)
+        If reply.StartsWith("Error:") Then
+            add_log("Server", reply)
             Exit Sub
         End If
         Dim str() As String
-        str = stx.Split("^")
+        str = reply.Split("^")
 
         If str.Length > 0 Then
             For i = 0 To str.Length - 1
@@ -74,7 +74,7 @@ Public Class FormInbox
 
                     If str(i).ToLower.Trim.Equals("no message is pending for reading.") Then
                         ' Logs the whole reply, not just this record.
-                        add_log("Server", stx)
+                        add_log("Server", reply)
                     Else
                         Dim spl() As String
                         spl = str(i).Trim.Split("~")
@@ -129,8 +129,7 @@ l0:
         Else
 l2:
             If Not lk.IsWriterLockHeld Then
-                ' -1 waits with no timeout.
-                lk.AcquireWriterLock(-1)
+                lk.AcquireWriterLock(Threading.Timeout.Infinite)
                 If msg.StartsWith("Error:") Then
                     type = "Error"
                     msg = msg.Substring(6).Trim
@@ -185,15 +184,13 @@ l0:
     Private Sub ButtonXSaveAsNote_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonXSaveAsNote.Click
         On Error Resume Next
         Dim i As Integer
-        Dim str As String = ""
-        Dim res As New Queue
         For i = 0 To Me.ListView1.CheckedItems.Count - 1
             Dim lt As ListViewItem = Me.ListView1.CheckedItems(i)
             ' Each checked message becomes its own note, "number : text", categorised "SMS".
-            Dim mItem As Outlook.NoteItem = g_olApp.CreateItem(Outlook.OlItemType.olNoteItem)
-            mItem.Body = lt.Text & " : " & lt.Tag
-            mItem.Categories = "SMS"
-            mItem.Save()
+            Dim noteItem As Outlook.NoteItem = g_olApp.CreateItem(Outlook.OlItemType.olNoteItem)
+            noteItem.Body = lt.Text & " : " & lt.Tag
+            noteItem.Categories = "SMS"
+            noteItem.Save()
         Next
         add_log("EasySMS", "Selected message save message to note folder")
     End Sub
@@ -217,10 +214,9 @@ l0:
     Private Sub ButtonXReply_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonXReply.Click
         On Error GoTo l1
         ' If the reply form is already open, the click does nothing.
-        If Not Me.f_.Visible Then
-            Me.AddOwnedForm(Me.f_)
+        If Not Me.replyForm.Visible Then
+            Me.AddOwnedForm(Me.replyForm)
             Dim i As Integer
-            Dim str As String = ""
 
             Dim res As New Queue
             For i = 0 To Me.ListView1.CheckedItems.Count - 1
@@ -233,16 +229,16 @@ l0:
                 End If
             Next
             If res.Count > 0 Then
-                Me.f_.txtMobile.Text = ""
+                Me.replyForm.txtMobile.Text = ""
 l0:
-                Me.f_.txtMobile.Text &= res.Dequeue & vbCrLf
+                Me.replyForm.txtMobile.Text &= res.Dequeue & vbCrLf
                 If res.Count <> 0 Then
                     GoTo l0
                 End If
-                Me.f_.txtMobile.Text = Me.f_.txtMobile.Text.Trim
+                Me.replyForm.txtMobile.Text = Me.replyForm.txtMobile.Text.Trim
             End If
             ' Modal, so the log line is written only after the reply form closes.
-            Me.f_.ShowDialog()
+            Me.replyForm.ShowDialog()
             add_log("EasySMS", "create new sms for selected number")
         End If
         Exit Sub

@@ -29,7 +29,7 @@ Partial Public Class FormReport
 
     End Sub
 
-    Private Sub Form1_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub FormReport_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Set_Theme()
         Try
             If TypeOf m_BaseColorScheme Is eOffice2007ColorScheme Then
@@ -73,9 +73,9 @@ Partial Public Class FormReport
 
     End Sub
 
-    Public Delegate Sub addlogCallback(ByVal type As [String], ByVal msg As [String])
+    Public Delegate Sub addlogCallback(ByVal type As String, ByVal msg As String)
 
-    Public Sub add_log(ByVal type As [String], ByVal msg As [String])
+    Public Sub add_log(ByVal type As String, ByVal msg As String)
 
         On Error GoTo L0
         ' The report threads call this too, so their calls are passed to the UI thread before any
@@ -87,7 +87,7 @@ Partial Public Class FormReport
             Do Until Not FormReport.lk.IsWriterLockHeld
                 Thread.Sleep(1000)
             Loop
-            lk.AcquireWriterLock(-1)
+            lk.AcquireWriterLock(Timeout.Infinite)
 
             ' A gateway reply starting with "Error:" is logged as type Error with those six
             ' characters removed.
@@ -109,34 +109,34 @@ Partial Public Class FormReport
 
                     ' The OLE date and the counter are joined as text, e.g. 41000.25 and 3 give
                     ' "41000.253".
-                    Dim xz As New ListViewItem(Now.ToOADate & ctr)
-                    xz.SubItems.Add("NetShell")
+                    Dim reportItem As New ListViewItem(Now.ToOADate & ctr)
+                    reportItem.SubItems.Add("NetShell")
                     If netshell_status(msg) Then
-                        xz.SubItems.Add("Success")
+                        reportItem.SubItems.Add("Success")
                     Else
-                        xz.SubItems.Add("Fail")
+                        reportItem.SubItems.Add("Fail")
                     End If
-                    xz.Selected = True
+                    reportItem.Selected = True
                     ' The Tag holds the full report text, which is shown in the text box on
                     ' selection and saved as the note body.
-                    xz.Tag = msg
-                    ListView1.Items.Add(xz)
-                    ListView1.TopItem = xz
+                    reportItem.Tag = msg
+                    ListView1.Items.Add(reportItem)
+                    ListView1.TopItem = reportItem
                     ListBox1.Items.Add("Receive new delivery report from NetShell.")
                     ctr = ctr + 1
                 ElseIf type.ToLower.Equals("starlink") Then
 
-                    Dim xz As New ListViewItem(Now.ToOADate & ctr)
-                    xz.SubItems.Add("StarLink")
+                    Dim reportItem As New ListViewItem(Now.ToOADate & ctr)
+                    reportItem.SubItems.Add("StarLink")
                     If starlink_status(msg) Then
-                        xz.SubItems.Add("Success")
+                        reportItem.SubItems.Add("Success")
                     Else
-                        xz.SubItems.Add("Fail")
+                        reportItem.SubItems.Add("Fail")
                     End If
-                    xz.Tag = msg
-                    xz.Selected = True
-                    ListView1.Items.Add(xz)
-                    ListView1.TopItem = xz
+                    reportItem.Tag = msg
+                    reportItem.Selected = True
+                    ListView1.Items.Add(reportItem)
+                    ListView1.TopItem = reportItem
                     ListBox1.Items.Add("Receive new delivery report from StarLink.")
                     ctr = ctr + 1
 
@@ -187,20 +187,20 @@ L0:
     End Sub
     Private Sub get_netshell_report()
         On Error GoTo L0
-        Dim x As New service.netshell.ServiceNeXT
+        Dim gateway As New service.netshell.ServiceNeXT
         add_log("Client", "your request for delevery report send to netshell server")
-        Dim str As [String] = x.account_reports(netshell_user, netshell_password)
+        Dim reply As String = gateway.account_reports(netshell_user, netshell_password)
 
 
         ' The gateway returns all reports in one string separated by "^"; each non-blank piece
         ' becomes one row.
-        Dim stra As String() = str.Split("^")
-        If stra.Length > 0 Then
+        Dim reports As String() = reply.Split("^")
+        If reports.Length > 0 Then
 
-            For i As Integer = 0 To stra.Length - 1 Step 1
+            For i As Integer = 0 To reports.Length - 1 Step 1
 
-                If stra(i).Trim.Length > 0 Then
-                    add_log("netshell", (stra(i).Trim))
+                If reports(i).Trim.Length > 0 Then
+                    add_log("netshell", (reports(i).Trim))
                 End If
             Next
         End If
@@ -214,17 +214,17 @@ L0:
     End Sub
     Private Sub get_starlink_report()
         On Error GoTo L0
-        Dim x As New service.starlink.ServiceNeXT
+        Dim gateway As New service.starlink.ServiceNeXT
         add_log("Client", "your request for delevery report send to starlink server")
-        Dim str As [String] = x.AccountReports(starlink_user, starlink_password)
+        Dim reply As String = gateway.AccountReports(starlink_user, starlink_password)
 
-        Dim stra As String() = str.Split("^")
-        If stra.Length > 0 Then
+        Dim reports As String() = reply.Split("^")
+        If reports.Length > 0 Then
 
-            For i As Integer = 0 To stra.Length - 1 Step 1
+            For i As Integer = 0 To reports.Length - 1 Step 1
 
-                If stra(i).Trim.Length > 0 Then
-                    add_log("starlink", (stra(i).Trim))
+                If reports(i).Trim.Length > 0 Then
+                    add_log("starlink", (reports(i).Trim))
                 End If
             Next
         End If
@@ -238,7 +238,7 @@ L0:
     ''' Any other text counts as success, so the wording and spelling must match what the gateway
     ''' sends.
     ''' </summary>
-    Public Function netshell_status(ByVal str As [String]) As Boolean
+    Public Function netshell_status(ByVal str As String) As Boolean
 
         If str.Equals("message recive from " & netshell_user & ", unable to send message due to time out.") Then
 
@@ -254,7 +254,7 @@ L0:
         Return True
 
     End Function
-    Public Function starlink_status(ByVal str As [String]) As Boolean
+    Public Function starlink_status(ByVal str As String) As Boolean
 
         If str.Equals("message recive from " & starlink_user & ", unable to send message due to time out.") Then
             Return (False)
@@ -296,10 +296,10 @@ L0:
         For ind = 0 To ListView1.CheckedItems.Count - 1 Step 1
             Dim item As ListViewItem = ListView1.CheckedItems(ind)
 
-            Dim strText As Outlook.NoteItem = g_olApp.CreateItem(Outlook.OlItemType.olNoteItem)
-            strText.Body = item.SubItems(1).Text & " : " & item.Tag
-            strText.Categories = "Delivery Report"
-            strText.Save()
+            Dim noteItem As Outlook.NoteItem = g_olApp.CreateItem(Outlook.OlItemType.olNoteItem)
+            noteItem.Body = item.SubItems(1).Text & " : " & item.Tag
+            noteItem.Categories = "Delivery Report"
+            noteItem.Save()
         Next
         add_log("EasySMS", "Selected delivery report save to note folder")
     End Sub

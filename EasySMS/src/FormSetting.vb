@@ -55,9 +55,8 @@ Public Class FormSetting
         On Error GoTo L1
         Do
             If lk.IsReaderLockHeld = False Then
-                ' A timeout of -1 waits without limit. The loop is left after the first pass that
-                ' takes the lock.
-                lk.AcquireReaderLock(-1)
+                ' The loop is left after the first pass that takes the lock.
+                lk.AcquireReaderLock(Threading.Timeout.Infinite)
 
                 ' ReadXml adds to rows already in the DataSet, so it is cleared first to keep row
                 ' 0 the one from the file.
@@ -144,7 +143,7 @@ L1:
     ''' One check box covers both gateways. Unchecking it re-enables both boxes but does not restore
     ''' the cleared text.
     ''' </summary>
-    Private Sub CheckBox2_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CheckBoxBlankPassword.CheckedChanged
+    Private Sub CheckBoxBlankPassword_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CheckBoxBlankPassword.CheckedChanged
         If CheckBoxBlankPassword.CheckState <> CheckState.Unchecked Then
             TextBoxNetshellPassword.Text = ""
             TextBoxNetshellPassword.Enabled = False
@@ -169,7 +168,7 @@ L1:
         On Error GoTo L1
         Do
             If lk.IsWriterLockHeld = False Then
-                lk.AcquireWriterLock(-1)
+                lk.AcquireWriterLock(Threading.Timeout.Infinite)
 
                 ' Nothing is written, not even the gateway choice or the route-on-error flag,
                 ' unless Save Password is checked.

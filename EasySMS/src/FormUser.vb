@@ -111,7 +111,6 @@ On Error GoTo ErrorHandler
 
         Dim numbers As String
 
-        objContactItem = TryCast(objfolder.Items.GetFirst, ContactItem)
 
         ' add detail
         For x = 1 To objfolder.Items.Count
@@ -146,7 +145,7 @@ ErrorHandler:
         Dim strItems As String()
         ' The queue keeps lines in first-seen order and skips repeats. Existing lines come first,
         ' then new selections.
-        Dim westcoast As New Queue
+        Dim recipients As New Queue
         If frm_main.txtMobile.Text.Trim.Length > 0 Then
 
             ' The String separator is passed as a Char, so the text is split on CR only. The
@@ -156,11 +155,11 @@ ErrorHandler:
             Dim i As Integer
             For i = 0 To strItems.Length - 1
 
-                If westcoast.Contains(strItems(i).Trim) Then
+                If recipients.Contains(strItems(i).Trim) Then
 
                 Else
 
-                    westcoast.Enqueue(strItems(i).Trim)
+                    recipients.Enqueue(strItems(i).Trim)
 
                 End If
 
@@ -177,25 +176,25 @@ ErrorHandler:
 
             ' A line counts as already present in either the "Name : number" form written here or
             ' as the bare number. For "Ann Lee;6512345" the form is "Ann Lee : 6512345".
-            If westcoast.Contains((strItems(UBound(strItems) - 1).Trim & " : " & strItems(UBound(strItems)))) Or westcoast.Contains(strItems(UBound(strItems)).Trim) Then
+            If recipients.Contains((strItems(UBound(strItems) - 1).Trim & " : " & strItems(UBound(strItems)))) Or recipients.Contains(strItems(UBound(strItems)).Trim) Then
 
             Else
 
-                westcoast.Enqueue((strItems(UBound(strItems) - 1).Trim & " : " & strItems(UBound(strItems)).Trim))
+                recipients.Enqueue((strItems(UBound(strItems) - 1).Trim & " : " & strItems(UBound(strItems)).Trim))
 
             End If
 
         Next
 
         ' When nothing is queued, the main form's text is left untouched.
-        If westcoast.Count > 0 Then
+        If recipients.Count > 0 Then
 
             frm_main.txtMobile.Text = ""
 
             Do
-                frm_main.txtMobile.Text = frm_main.txtMobile.Text & westcoast.Dequeue() & vbCrLf
+                frm_main.txtMobile.Text = frm_main.txtMobile.Text & recipients.Dequeue() & vbCrLf
 
-            Loop Until westcoast.Count = 0
+            Loop Until recipients.Count = 0
 
             ' This drops the trailing CRLF left after the last line.
             frm_main.txtMobile.Text = frm_main.txtMobile.Text.Trim()

@@ -32,7 +32,7 @@ Public Class FrmClient
         txtMobile.Text = ""
         txtSMS.Text = ""
     End Sub
-    Private Sub Form1_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub FrmClient_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         On Error GoTo L0
         Set_Theme()
         txtOrig.Text = "EasySMS"

@@ -200,8 +200,7 @@ On Error GoTo ErrorHandler
 
 pending:
         If lk.IsReaderLockHeld() = False Then
-            ' -1 waits for the reader lock without a timeout.
-            lk.AcquireReaderLock(-1)
+            lk.AcquireReaderLock(Timeout.Infinite)
             ' When config.xml is missing, nothing is read and the current module values stay as
             ' they are.
             Settings.Clear()

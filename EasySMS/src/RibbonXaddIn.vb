@@ -86,9 +86,9 @@ Public Class RibbonXaddIn
     Private Sub get_starlink_balance()
         ' Any failure, including one thrown by print_log, is logged under the type "Error".
         On Error GoTo l0
-        Dim balance As New service.starlink.ServiceNeXT
-        Dim blnc As String = balance.AccountInformation(ModuleOutlook.starlink_user, ModuleOutlook.starlink_password)
-        print_log("StarLink ", blnc)
+        Dim gateway As New service.starlink.ServiceNeXT
+        Dim balance As String = gateway.AccountInformation(ModuleOutlook.starlink_user, ModuleOutlook.starlink_password)
+        print_log("StarLink ", balance)
         Return
 l0:
         print_log("Error", Err.Description)
@@ -96,9 +96,9 @@ l0:
 
     Private Sub get_netshell_balance()
         On Error GoTo l0
-        Dim balance As New service.netshell.ServiceNeXT
-        Dim blnc As String = balance.account_information(ModuleOutlook.netshell_user, ModuleOutlook.netshell_password)
-        print_log("NetShell", blnc)
+        Dim gateway As New service.netshell.ServiceNeXT
+        Dim balance As String = gateway.account_information(ModuleOutlook.netshell_user, ModuleOutlook.netshell_password)
+        print_log("NetShell", balance)
         Return
 l0:
         print_log("Error", Err.Description)
