@@ -12,7 +12,6 @@ Imports Xunit
 Public Class AdminPagesTests
     Private ReadOnly Tag As String = Guid.NewGuid.ToString("N").Substring(0, 6)
 
-    ' job 1
     <Fact> Public Sub LoginSignsInAndReturnsToReturnUrl()
         Dim s As New WebSession(Site)
         s.Get("login.aspx?message=%3Cb%3Eplease&ReturnUrl=service_manager.aspx")
@@ -24,7 +23,7 @@ Public Class AdminPagesTests
         Assert.EndsWith("/service_manager.aspx", s.Url)
     End Sub
 
-    ' job 2: a web user goes to web.config and can sign in; a mobile user gets the 10-day note
+    ' A web user goes to web.config and can sign in; a mobile user gets the 10-day note
     <Fact> Public Sub RegisterAddsWebAndMobileUsers()
         Dim s As WebSession = Admin()
         Register(s, "", "w" & Tag & "@example.com", "abcdef1")
@@ -38,7 +37,7 @@ Public Class AdminPagesTests
         Assert.Contains("profile valid for 10 days", s.Html)
     End Sub
 
-    ' job 3: each type is added, and reloaded by ?service_rule=
+    ' Each type is added, and reloaded by ?service_rule=
     <Fact> Public Sub ServiceAddsEachTypeAndReloadsIt()
         Dim s As WebSession = Admin()
         Dim extra As New Dictionary(Of String, String()) From {
@@ -53,7 +52,7 @@ Public Class AdminPagesTests
         Next
     End Sub
 
-    ' job 3: Broadcast/Forward targets, the group list among them; another group rule shows its own groups
+    ' Broadcast/Forward targets, the group list among them; another group rule shows its own groups
     <Fact> Public Sub ServiceSavesForwardTargets()
         Dim s As WebSession = Admin()
         s.Get("group.aspx?new_group=public")
@@ -95,7 +94,7 @@ Public Class AdminPagesTests
         Assert.Equal(proposals + 1, Number(AddService(s, "proposal", "d" & Tag)))
     End Sub
 
-    ' job 4: filter, page, edit and remove
+    ' Filter, page, edit and remove
     <Fact> Public Sub ServiceManagerFiltersPagesEditsAndRemoves()
         Dim s As WebSession = Admin()
         Dim rule As String = AddService(s, "request", "r" & Tag)
@@ -131,7 +130,7 @@ Public Class AdminPagesTests
         Assert.Contains("new reply " & Tag, s.Html)
     End Sub
 
-    ' job 5: keywords of every service but Broadcast/Forward, paged
+    ' Keywords of every service but Broadcast/Forward, paged
     <Fact> Public Sub ServiceKeywordListsKeywordsWithoutForwards()
         Dim s As WebSession = Admin()
         AddService(s, "forward", "x" & Tag, "TextBox_Keyword_mobile_number", "xk" & Tag)
@@ -182,7 +181,7 @@ Public Class AdminPagesTests
         Assert.Contains("password start with letter", s.Html)
     End Sub
 
-    ' job 13: the master's date and links; an unhandled error shows genericerror.aspx
+    ' The master's date and links; an unhandled error shows genericerror.aspx
     <Fact> Public Sub MasterLinksPagesAndErrorsShowGenericError()
         Dim s As New WebSession(Site)
         s.Get("Service_keyword.aspx")

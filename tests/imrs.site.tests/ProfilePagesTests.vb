@@ -10,7 +10,7 @@ Imports Xunit
 Public Class ProfilePagesTests
     Private ReadOnly Tag As String = Guid.NewGuid.ToString("N").Substring(0, 6)
 
-    ' job 6: new public group with a subscribed service, then reloaded by ?group_rule=
+    ' New public group with a subscribed service, then reloaded by ?group_rule=
     <Fact> Public Sub GroupAddsPublicGroupAndReloadsIt()
         Dim s As WebSession = Admin()
         AddService(s, "general", "g" & Tag, "true")
@@ -24,7 +24,7 @@ Public Class ProfilePagesTests
         Assert.Equal("Update Group", Regex.Match(s.Html, "name=""[^""]*ButtonUpdate"" value=""([^""]*)""").Groups(1).Value)
     End Sub
 
-    ' job 7: list, filter by type, edit and remove a group
+    ' List, filter by type, edit and remove a group
     <Fact> Public Sub GroupManagerFiltersEditsAndRemoves()
         Dim s As WebSession = Admin()
         Dim pub As String = AddGroup(s, "public", "pub" & Tag)
@@ -46,7 +46,7 @@ Public Class ProfilePagesTests
         Assert.DoesNotContain("per" & Tag, s.Html)
     End Sub
 
-    ' job 8: a mobile user's groups, expiry, counters and disable flag are saved
+    ' A mobile user's groups, expiry, counters and disable flag are saved
     <Fact> Public Sub MobileProfileSavesTheProfile()
         Dim s As WebSession = Admin()
         Dim grp As String = AddGroup(s, "public", "mp" & Tag)
@@ -69,7 +69,7 @@ Public Class ProfilePagesTests
         Assert.Matches("value=""0"" name=""[^""]*TextBoxSMSCount""", s.Html)
     End Sub
 
-    ' job 9: a new web password is mailed to the sink and replaces the old one; web and mobile profiles
+    ' A new web password is mailed to the sink and replaces the old one; web and mobile profiles
     ' are removed, a removed web user signs in no more; "edit" of a mobile profile opens mobile_profile.aspx
     <Fact> Public Sub ProfileManagerMailsPasswordAndRemovesProfiles()
         Dim s As WebSession = Admin()
@@ -102,7 +102,7 @@ Public Class ProfilePagesTests
         Assert.Null(Seek(s, "r" & Tag))
     End Sub
 
-    ' job 10: auto-forward groups, rule and disable flag of a General service
+    ' Auto-forward groups, rule and disable flag of a General service
     <Fact> Public Sub ForwardManagerSavesAutoForward()
         Dim s As WebSession = Admin()
         Dim grp As String = AddGroup(s, "public", "fw" & Tag) & ";fw" & Tag
@@ -119,7 +119,7 @@ Public Class ProfilePagesTests
         Assert.DoesNotMatch("CheckBoxIsDisableAutoForward""[^>]*checked", s.Html)
     End Sub
 
-    ' job 11: proposals recorded by the engine, newest first, with the marquee of the service
+    ' Proposals recorded by the engine, newest first, with the marquee of the service
     <Fact> Public Sub ProposalListsEngineProposalsNewestFirst()
         Dim s As WebSession = Admin()
         AddService(s, "proposal", "p" & Tag, "false", "I" & Tag)
@@ -132,7 +132,7 @@ Public Class ProfilePagesTests
         Assert.StartsWith("15|12", rows)
     End Sub
 
-    ' job 12: the typed text goes to the engine and each reply is shown
+    ' The typed text goes to the engine and each reply is shown
     <Fact> Public Sub MessengerShowsSentTextAndReply()
         Dim s As WebSession = Admin()
         AddService(s, "general", "h" & Tag, "false")
